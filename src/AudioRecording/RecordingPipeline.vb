@@ -1,0 +1,566 @@
+Namespace AudioRecording
+    ''' <summary>
+    ''' Queues track tag sets and records them one at a time on a background loop. Each finished
+    ''' recording then goes to a second loop for conversion. Both loops poll every 500 ms. Both
+    ''' queues are stacks, so the last job pushed runs first.
+    ''' </summary>
+    Friend Class RecordingPipeline
+        Implements IDisposable
+
+        ''' --- Private ---------------------------------------------------------------------------------
+
+        Private mobjDictionary As TrackTags = Nothing
+        Private ReadOnly mstrSessionId As String
+        Private mobjRestartStack As Stack(Of TrackTags) = Nothing
+        Private mobjConvertStack As Stack(Of TrackTags) = Nothing
+        Private WithEvents MobjRecThread As WaveRecorder = Nothing
+        Private WithEvents MobjCnvThread As RecordingPipeline2 = Nothing
+        Private mbolRecLoop As Boolean
+        Private mbolCnvLoop As Boolean
+
+        ''' --- IDisposable -----------------------------------------------------------------------------
+        Private mbolDisposed As Boolean
+
+#Region "イベント"
+
+        Public Event MessageRaised As MessageCallback
+        Public Event PairRaised As PairCallback
+        Public Event ConversionDrained As CompletedCallback
+        Public Event ProcessingFinished As FinishedCallback
+
+#End Region
+
+        ''' --- Property --------------------------------------------------------------------------------
+
+        Public Property Active() As Boolean
+            Get
+                ' Each property below forwards to a field of the current tag set under a different
+                ' name. mobjDictionary is Nothing after Init, so these need it assigned first.
+                Return mobjDictionary.IsExplicit
+            End Get
+            Set(value As Boolean)
+                mobjDictionary.IsExplicit = value
+            End Set
+        End Property
+
+        Public Property Visible() As Boolean
+            Get
+                Return mobjDictionary.IsInstrumental
+            End Get
+            Set(value As Boolean)
+                mobjDictionary.IsInstrumental = value
+            End Set
+        End Property
+
+        Public Property Title() As String
+            Get
+                Return mobjDictionary.Title
+            End Get
+            Set(value As String)
+                mobjDictionary.Title = value
+            End Set
+        End Property
+
+        Public Property StartTime() As DateTime
+            Get
+                Return mobjDictionary.ReleaseDate
+            End Get
+            Set(value As DateTime)
+                mobjDictionary.ReleaseDate = value
+            End Set
+        End Property
+
+        Public Property EndTime() As DateTime
+            Get
+                Return mobjDictionary.RecordedDate
+            End Get
+            Set(value As DateTime)
+                mobjDictionary.RecordedDate = value
+            End Set
+        End Property
+
+        Public Property Level() As Byte
+            Get
+                Return mobjDictionary.TrackNumber
+            End Get
+            Set(value As Byte)
+                mobjDictionary.TrackNumber = value
+            End Set
+        End Property
+
+        Public Property Priority() As Byte
+            Get
+                Return mobjDictionary.DiscNumber
+            End Get
+            Set(value As Byte)
+                mobjDictionary.DiscNumber = value
+            End Set
+        End Property
+
+        Public Property Locked() As Boolean
+            Get
+                Return mobjDictionary.IsCompilation
+            End Get
+            Set(value As Boolean)
+                mobjDictionary.IsCompilation = value
+            End Set
+        End Property
+
+        Public Property Scale() As Single
+            Get
+                Return mobjDictionary.Volume
+            End Get
+            Set(value As Single)
+                mobjDictionary.Volume = value
+            End Set
+        End Property
+
+        Public Property Channel() As Byte
+            Get
+                Return mobjDictionary.Quality
+            End Get
+            Set(value As Byte)
+                mobjDictionary.Quality = value
+            End Set
+        End Property
+
+        Public Property Muted() As Boolean
+            Get
+                Return mobjDictionary.IsFavorite
+            End Get
+            Set(value As Boolean)
+                mobjDictionary.IsFavorite = value
+            End Set
+        End Property
+
+        Public Property Offset() As Short
+            Get
+                Return mobjDictionary.Duration
+            End Get
+            Set(value As Short)
+                mobjDictionary.Duration = value
+            End Set
+        End Property
+
+        Public Property Hidden() As Boolean
+            Get
+                Return mobjDictionary.IsMono
+            End Get
+            Set(value As Boolean)
+                mobjDictionary.IsMono = value
+            End Set
+        End Property
+
+        Public Property Repeat() As Boolean
+            Get
+                Return mobjDictionary.IsProtected
+            End Get
+            Set(value As Boolean)
+                mobjDictionary.IsProtected = value
+            End Set
+        End Property
+
+        Public Property Selected() As Boolean
+            Get
+                Return mobjDictionary.IsHidden
+            End Get
+            Set(value As Boolean)
+                mobjDictionary.IsHidden = value
+            End Set
+        End Property
+
+        Public Property Mode() As Byte
+            Get
+                Return mobjDictionary.Encoding
+            End Get
+            Set(value As Byte)
+                mobjDictionary.Encoding = value
+            End Set
+        End Property
+
+        Public Property Enabled() As Boolean
+            Get
+                Return mobjDictionary.IsLocked
+            End Get
+            Set(value As Boolean)
+                mobjDictionary.IsLocked = value
+            End Set
+        End Property
+
+        Public Property Label() As String
+            Get
+                Return mobjDictionary.Artist
+            End Get
+            Set(value As String)
+                mobjDictionary.Artist = value
+            End Set
+        End Property
+
+        Public Property Path() As String
+            Get
+                Return mobjDictionary.Album
+            End Get
+            Set(value As String)
+                mobjDictionary.Album = value
+            End Set
+        End Property
+
+        Public Property Description() As String
+            Get
+                Return mobjDictionary.Comment
+            End Get
+            Set(value As String)
+                mobjDictionary.Comment = value
+            End Set
+        End Property
+
+        Public Property Status() As Byte
+            Get
+                Return mobjDictionary.Category
+            End Get
+            Set(value As Byte)
+                mobjDictionary.Category = value
+            End Set
+        End Property
+
+        Public ReadOnly Property SessionId() As String
+            Get
+                Return mstrSessionId
+            End Get
+        End Property
+
+        ''' --- Constructor -----------------------------------------------------------------------------
+
+        Public Sub New()
+            Init()
+        End Sub
+
+        ''' --- Public ----------------------------------------------------------------------------------
+
+        Friend Sub PushCurrent()
+            Try
+
+                ' The record loop picks this up within about 500 ms once the recorder is idle.
+                mobjRestartStack.Push(mobjDictionary)
+
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Stops only the job with this key. ProcessingFinished is raised once for each stage
+        ''' stopped, so up to twice.
+        ''' </summary>
+        Friend Sub FlushPending(strKey As String)
+            Try
+
+                If MobjRecThread.IsRecording(strKey) Then
+                    MobjRecThread.Cancel()
+                    RaiseEvent ProcessingFinished()
+                End If
+
+                If MobjCnvThread.IsRecording(strKey) Then
+                    MobjCnvThread.Stop()
+                    RaiseEvent ProcessingFinished()
+                End If
+
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Stops whatever is running without raising ProcessingFinished. The stacks are left as
+        ''' they are, so queued jobs still start afterwards.
+        ''' </summary>
+        Friend Sub FlushPending()
+            Try
+
+                If MobjRecThread.IsRecording() Then
+                    MobjRecThread.Cancel()
+                End If
+
+                If MobjCnvThread.IsRecording() Then
+                    MobjCnvThread.Stop()
+                End If
+
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Or, not OrElse, so both stages are always asked. Jobs still waiting in the stacks do not
+        ''' count. An exception gives False.
+        ''' </summary>
+        Friend Function HasPending(strKey As String) As Boolean
+            Dim bolResult As Boolean = False
+            Try
+
+                bolResult = MobjRecThread.IsRecording(strKey) Or
+                        MobjCnvThread.IsRecording(strKey)
+
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+
+            Return bolResult
+        End Function
+
+        Friend Function HasPending() As Boolean
+            Dim bolResult As Boolean = False
+            Try
+
+                bolResult = MobjRecThread.IsRecording() Or
+                        MobjCnvThread.IsRecording()
+
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+
+            Return bolResult
+        End Function
+
+#Region "イベントハンドラ"
+
+        Private Sub RecThread_StatusRaised(strMessage As String, strKey As String) Handles MobjRecThread.StatusRaised
+            Try
+
+                RaiseEvent PairRaised(strMessage, strKey)
+
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+        End Sub
+
+        Private Sub RecThread_MessageRaised(strMessage As String) Handles MobjRecThread.MessageRaised
+            Try
+
+                RaiseEvent MessageRaised(strMessage)
+
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' This is the only link from recording to conversion. A later completion is converted
+        ''' before an earlier one still waiting.
+        ''' </summary>
+        Private Sub RecThread_CompletedRaised(objItem As TrackTags) Handles MobjRecThread.CompletedRaised
+            Try
+
+                mobjConvertStack.Push(objItem)
+
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+        End Sub
+
+        Private Sub CnvThread_MessageReceived(strMessage As String) Handles MobjCnvThread.MessageReceived
+            Try
+
+                RaiseEvent MessageRaised(strMessage)
+
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+        End Sub
+
+        Private Sub CnvThread_ProgressReceived(strMessage As String, strKey As String) Handles MobjCnvThread.ProgressReceived
+            Try
+
+                RaiseEvent PairRaised(strMessage, strKey)
+
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+        End Sub
+
+#End Region
+
+        ''' --- Private ---------------------------------------------------------------------------------
+
+        Private Async Sub StartRecordLoop()
+            ' Async Sub, so Init does not wait. The await ends only when the loop stops, and a
+            ' loop exception is reported through MessageRaised.
+            Try
+                Await Task.Run(New Action(AddressOf RecordLoop))
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+        End Sub
+
+        Private Async Sub StartConvertLoop()
+            Try
+                Await Task.Run(New Action(AddressOf ConvertLoop))
+            Catch ex As System.Exception
+                '   ログ
+                UserException(ex)
+            End Try
+        End Sub
+
+#Region "例外発生時にLogへメッセージ送付"
+
+        ''' <summary>
+        ''' Any failure while reporting is swallowed, so a handler error never reaches the caller or
+        ''' a loop thread.
+        ''' </summary>
+        Private Sub UserException(objException As System.Exception)
+            Try
+
+                RaiseEvent MessageRaised(objException.Message & vbCrLf & objException.StackTrace)
+
+            Catch ex As System.Exception
+            End Try
+        End Sub
+
+#End Region
+
+#Region "Initialize"
+
+        ''' <summary>
+        ''' Stacks and workers must exist before the loops start, because each loop touches them on
+        ''' its first pass. Each flag is set before its loop starts. Any failure here is silently
+        ''' ignored.
+        ''' </summary>
+        Private Sub Init()
+            Try
+
+                mobjRestartStack = New Stack(Of TrackTags)()
+                mobjConvertStack = New Stack(Of TrackTags)()
+                mobjDictionary = Nothing
+                MobjRecThread = New WaveRecorder()
+                MobjCnvThread = New RecordingPipeline2()
+                mbolRecLoop = True
+                StartRecordLoop()
+                mbolCnvLoop = True
+                StartConvertLoop()
+
+            Catch ex As System.Exception
+            End Try
+        End Sub
+
+#End Region
+
+#Region "Terminate"
+
+        ''' <summary>
+        ''' The flags are cleared first so each loop exits after its current pass. Clearing the
+        ''' stacks drops jobs not yet recorded or converted.
+        ''' </summary>
+        Private Sub Terminate()
+            Try
+
+                mbolRecLoop = False
+                mbolCnvLoop = False
+
+                If MobjRecThread IsNot Nothing Then
+                    MobjRecThread.Cancel()
+                    MobjRecThread.Dispose()
+                    MobjRecThread = Nothing
+                End If
+
+                If MobjCnvThread IsNot Nothing Then
+                    MobjCnvThread.Stop()
+                    MobjCnvThread.Dispose()
+                    MobjCnvThread = Nothing
+                End If
+
+                mobjRestartStack.Clear()
+                mobjRestartStack = Nothing
+                mobjConvertStack.Clear()
+                mobjConvertStack = Nothing
+
+            Catch ex As System.Exception
+            End Try
+        End Sub
+
+#End Region
+
+#Region "Dispose(boolean)"
+
+        ''' <summary>
+        ''' The flag is set even when disposing is False, so a later call does nothing.
+        ''' </summary>
+        Protected Overridable Sub Dispose(disposing As Boolean)
+            If Not mbolDisposed Then
+                If disposing Then
+                    Terminate()
+                End If
+            End If
+            mbolDisposed = True
+        End Sub
+
+#End Region
+
+#Region "Dispose()"
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Dispose(True)
+            GC.SuppressFinalize(Me)
+        End Sub
+
+#End Region
+
+        ''' <summary>
+        ''' Runs on a pool thread. The body always runs once, and the flag is checked only after
+        ''' each pass.
+        ''' </summary>
+        Private Sub RecordLoop()
+            Do
+                ' A new job starts only when the recorder is idle.
+                If MobjRecThread.IsRecording() Or mobjRestartStack.Count = 0 Then
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(500)
+                Else
+                    MobjRecThread.Start(mobjRestartStack.Pop())
+                End If
+            Loop While mbolRecLoop
+        End Sub
+
+        Private Sub ConvertLoop()
+            Do
+                If MobjCnvThread.IsRecording() Or mobjConvertStack.Count = 0 Then
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(500)
+                Else
+                    ' The same rule applies here: a new job starts only when the converter is
+                    ' idle.
+                    MobjCnvThread.RunJob(mobjConvertStack.Pop())
+                    If mobjConvertStack.Count = 0 Then
+                        ' Raised on the pool thread, so form handlers must marshal to the UI
+                        ' thread. It fires each time a handoff leaves the stack empty.
+                        RaiseEvent ConversionDrained()
+                    End If
+                End If
+            Loop While mbolCnvLoop
+        End Sub
+
+#Region "デリゲート"
+
+        Public Delegate Sub MessageCallback(strMessage As String)
+        ''' <summary>
+        ''' strKey identifies the job the message belongs to, matching the key passed to
+        ''' FlushPending and HasPending.
+        ''' </summary>
+        Public Delegate Sub PairCallback(strMessage As String, strKey As String)
+        Public Delegate Sub CompletedCallback()
+        Public Delegate Sub FinishedCallback()
+
+#End Region
+
+    End Class
+End Namespace
