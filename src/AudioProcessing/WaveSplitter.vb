@@ -1243,6 +1243,25 @@ Partial Friend Class WaveSplitter
 
     End Function
 
+    Private Shared Function CalcFull(ByVal src As Short, ByVal max As Short) As Short
+
+        ' A silent file (peak 0) keeps its samples. Otherwise the peak maps to full scale, clamped
+        ' to the Short range.
+        If max = 0 Then
+            Return src
+        End If
+
+        Dim dst As Double = (_maxSampleFull / max) * src
+        If dst > _maxSampleFull Then
+            dst = _maxSampleFull
+        ElseIf dst < _minSampleFull Then
+            dst = _minSampleFull
+        End If
+
+        Return CShort(dst)
+
+    End Function
+
 #End Region
 
 #Region "　非公開クラス変数の定義　"

@@ -15,6 +15,18 @@ Namespace AudioRecording
 
         ''' --- Public ----------------------------------------------------------------------------------
 
+        ''' <summary>
+        ''' Trims the text and replaces each character a Windows file name can't hold, and each
+        ''' comma (reserve.csv is written without quotes), with '_'.
+        ''' </summary>
+        Public Function strGetShaped(ByVal strText As String) As String
+            Dim strResult As String = Trim(strText)
+            For Each chrBad As Char In "\/:*?""<>|,"
+                strResult = strResult.Replace(chrBad, "_"c)
+            Next
+            Return strResult
+        End Function
+
         Public Enum ErrorLevel As Short
             ''' <summary>
             ''' The sign carries the outcome: negative failed, zero none, positive succeeded.

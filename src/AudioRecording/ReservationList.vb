@@ -97,6 +97,16 @@ Namespace AudioRecording
             Return ret
         End Function
 
+        ''' <summary>
+        ''' Stores the record under its Label key, replacing one already stored under that key.
+        ''' </summary>
+        Public Sub ReserveUpdate(ByVal record As TagHelpers.TagRecord)
+            If mSimpleField.Contains(record.Label) Then
+                mSimpleField.Remove(record.Label)
+            End If
+            mSimpleField.Add(record, record.Label)
+        End Sub
+
         Public Function GetItem(ByVal keyString As String) As TagHelpers.TagRecord
 
             Dim ret As TagHelpers.TagRecord = CType(Nothing, TagHelpers.TagRecord)
@@ -428,7 +438,7 @@ Namespace AudioRecording
                     itemData.Flags = CType(text(16), Byte)
 
                     '設定取得
-                    SetReserve(itemData)
+                    ReserveUpdate(itemData)
                 End While
 
             Catch ex As Exception

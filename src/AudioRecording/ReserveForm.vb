@@ -1218,6 +1218,65 @@ Partial Public Class ReserveForm
 #Region "一時ウィンドウプロシージャ"
 
     '******************************************************************************
+    '* 機能      作業後の電源処理
+    '* 関数名    Private Sub RefreshWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    '* 処理      
+    '* 戻り値 
+    '* 機能説明  処理中の予約がなければ、選ばれた電源処理をカウントダウンの後に行います
+    '******************************************************************************
+    Private Sub RefreshWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+
+        Try
+            If MbytRecordQuality = PowerNone OrElse MobjTask.HasPending() Then
+                Exit Sub
+            End If
+
+            Select Case MbytRecordQuality
+                Case PowerOff
+                    RaiseEvent MessageRaised(MsgPowerOff)
+                    Me.Invoke(New Action(Of CountdownForm.PowerAction)(AddressOf ExecPower), CountdownForm.PowerAction.PowerOff)
+                Case PowerStandby
+                    RaiseEvent MessageRaised(MsgStandby)
+                    Me.Invoke(New Action(Of CountdownForm.PowerAction)(AddressOf ExecPower), CountdownForm.PowerAction.Standby)
+                Case PowerHibernate
+                    RaiseEvent MessageRaised(MsgHibernate)
+                    Me.Invoke(New Action(Of CountdownForm.PowerAction)(AddressOf ExecPower), CountdownForm.PowerAction.Hibernate)
+            End Select
+
+        Catch ex As Exception
+            RaiseEvent ErrorOccurred(ex)
+        End Try
+
+    End Sub
+
+    '******************************************************************************
+    '* 機能      電源処理
+    '* 関数名    Private Sub ExecPower(ByVal intAction As CountdownForm.PowerAction)
+    '* 処理      Private,Sub
+    '* 戻り値 
+    '* 機能説明  カウントダウンを表示し、OKなら電源処理を行います (キャンセルなら何もしない)
+    '******************************************************************************
+    Private Sub ExecPower(ByVal intAction As CountdownForm.PowerAction)
+
+        Using objCountdown As New CountdownForm
+            objCountdown.StartCountdown(intAction)
+            If objCountdown.ShowDialog() <> DialogResult.OK Then
+                Exit Sub
+            End If
+        End Using
+
+        Select Case intAction
+            Case CountdownForm.PowerAction.PowerOff
+                RaiseEvent Completed()
+            Case CountdownForm.PowerAction.Standby
+                Application.SetSuspendState(PowerState.Suspend, False, False)
+            Case CountdownForm.PowerAction.Hibernate
+                Application.SetSuspendState(PowerState.Hibernate, False, False)
+        End Select
+
+    End Sub
+
+    '******************************************************************************
     '* 機能      予約データのエラー通知
     '* 関数名    Private Sub DownLoadState(ByVal objException As Exception)
     '* 処理      Private,Sub

@@ -389,6 +389,22 @@ Partial Friend Class WaveRecorder
 
     End Sub
 
+    Private Sub fpDispose()
+
+        Try
+
+            If Me.MobjRec IsNot Nothing Then
+                Me.MobjRec.Dispose()
+                Me.MobjRec = Nothing
+            End If
+            Me.arrRecNames = Nothing
+
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
     ''' <summary>
     ''' コンストラクタ
     ''' </summary>

@@ -22,5 +22,9 @@ Public Class LicenseDialog
         End Try
     End Sub
 
+    Private Sub CloseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.Close()
+    End Sub
+
 End Class
 End Namespace

@@ -489,6 +489,17 @@ Friend Class MainForm
 
     End Sub
 
+    '*** <summary>起動完了後の処理: 録音デバイスの確認</summary>
+    Private Sub SyncWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+        Try
+            If NAudio.Wave.WaveInEvent.DeviceCount = 0 Then
+                Me.LogView.AddLogEntry(NO_SOUND_DEVICE)
+            End If
+        Catch ex As Exception
+            Me.ExceptionProc(ex)
+        End Try
+    End Sub
+
     '*** <summary>音華終了時の処理</summary>
     Private Sub MainForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 

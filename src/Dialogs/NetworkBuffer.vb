@@ -46,6 +46,16 @@ Partial Class NetworkBuffer
     End Sub
 
     '''<summary>
+    '''容量チェック: 負の容量は例外
+    '''</summary>
+    Private Shared Function CByteSize(ByVal byteSize As Integer) As Integer
+        If byteSize < 0 Then
+            Throw New ArgumentOutOfRangeException(NameOf(byteSize))
+        End If
+        Return byteSize
+    End Function
+
+    '''<summary>
     '''Byte型インデクサ
     '''</summary>
     '''<remarks></remarks>

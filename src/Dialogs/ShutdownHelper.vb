@@ -76,6 +76,34 @@ Partial Module ShutdownHelper
 
     End Sub
 
+    ''' <summary>
+    ''' プロセスのシャットダウン特権を有効にする
+    ''' </summary>
+    Private Sub EnableShutdownPrivilege()
+        Const TOKEN_ADJUST_PRIVILEGES As Int32 = &H20
+        Const TOKEN_QUERY As Int32 = &H8
+        Const SE_PRIVILEGE_ENABLED As Int32 = &H2
+        Const SE_SHUTDOWN_NAME As String = "SeShutdownPrivilege"
+
+        Dim hToken As IntPtr = IntPtr.Zero
+        If Not OpenProcessToken(GetCurrentProcess(), TOKEN_ADJUST_PRIVILEGES Or TOKEN_QUERY, hToken) Then
+            Throw New System.ComponentModel.Win32Exception()
+        End If
+        Try
+            Dim tp As TokenPrivileges
+            tp.PrivilegeCount = 1
+            tp.Attributes = SE_PRIVILEGE_ENABLED
+            If Not LookupPrivilegeValue(Nothing, SE_SHUTDOWN_NAME, tp.Luid) Then
+                Throw New System.ComponentModel.Win32Exception()
+            End If
+            If Not AdjustTokenPrivileges(hToken, False, tp, 0, IntPtr.Zero, IntPtr.Zero) Then
+                Throw New System.ComponentModel.Win32Exception()
+            End If
+        Finally
+            CloseHandle(hToken)
+        End Try
+    End Sub
+
 End Module
 #End Region
 End Namespace

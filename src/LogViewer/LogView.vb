@@ -125,6 +125,23 @@ Partial Public Class LogView
 
 #Region "ログ表示"
     ''' <summary>
+    ''' Adds one dated line on the UI thread, keeps at most C_MAX_LISTCOUNT lines and shows the
+    ''' newest.
+    ''' </summary>
+    Private Sub WriteMessage(ByVal strMessage As String)
+        If Me.LogListBox.InvokeRequired Then
+            Me.LogListBox.Invoke(New LogMessageHandler(AddressOf WriteMessage), strMessage)
+            Exit Sub
+        End If
+
+        Me.LogListBox.Items.Add(Format(Now, C_LOG_SECTION) & C_ADD_STR & strMessage)
+        Do While Me.LogListBox.Items.Count > C_MAX_LISTCOUNT
+            Me.LogListBox.Items.RemoveAt(0)
+        Loop
+        Me.LogListBox.TopIndex = Me.LogListBox.Items.Count - 1
+    End Sub
+
+    ''' <summary>
     ''' Errors are shown in a message box and not passed on to the caller.
     ''' </summary>
     Public Sub AddLogEntry(ByVal strMessage As String)

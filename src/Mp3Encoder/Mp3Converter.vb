@@ -142,6 +142,11 @@ Partial Public Class Mp3Converter
 
     End Sub
 
+    Private Sub class_terminate()
+        ' A running Encode stops, as Cancel does.
+        mAbort = True
+    End Sub
+
     Public Sub New()
 
         class_initialize()

@@ -162,6 +162,21 @@ Namespace Recording
             End Try
         End Sub
 
+        ''' <summary>
+        ''' 録音を止めてWAVEファイルを閉じる (ヘッダに最終の長さが書かれる)
+        ''' </summary>
+        Private Sub CaptureAbort()
+            If objWaveIn IsNot Nothing Then
+                objWaveIn.StopRecording()
+                objWaveIn.Dispose()
+                objWaveIn = Nothing
+            End If
+            If objWaveFile IsNot Nothing Then
+                objWaveFile.Dispose()
+                objWaveFile = Nothing
+            End If
+        End Sub
+
 #End Region
 #Region "Dispose処理"
         ''' <summary>
