@@ -198,6 +198,7 @@ Friend Class MainForm
                     Else
                         ' Saved bounds are applied as stored. A height or width below the designer
                         ' MinimumSize of 320x240 is raised by the form.
+                        MyBase.StartPosition = FormStartPosition.Manual
                         MyBase.Top = CInt(strGetTop)
                         MyBase.Left = CInt(strGetLeft)
                         MyBase.Height = CInt(strGetHeight)

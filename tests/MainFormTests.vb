@@ -1,0 +1,66 @@
+Imports Dialogs
+
+''' <summary>The start, the close and the settings in onka.ini, as the program joins them.</summary>
+Public Class MainFormTests
+
+    Private ReadOnly mstrIni As String = Application.StartupPath & "/onka.ini"
+
+    Private Shared Function StartMain() As MainForm
+        Dim objForm As New MainForm()
+        objForm.Show()
+        Application.DoEvents()
+        Return objForm
+    End Function
+
+    Private Sub CloseMain(ByVal objForm As MainForm)
+        objForm.Close()
+        Application.DoEvents()
+        objForm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub StartsAndSettingsSurviveCloseAndStart()
+        For Each strFile As String In {"onka.ini", "reserve.csv", "log.txt"}
+            File.Delete(Path.Combine(Application.StartupPath, strFile))
+        Next
+
+        Dim objFirst As MainForm = StartMain()
+        Assert.Equal("音華(オンカ)", objFirst.Text)
+        Assert.Contains("音華起動しました", objFirst.LogView.LogListBox.Items(0).ToString())
+        objFirst.SetBounds(70, 60, 700, 450)
+        objFirst.MenuReserveExecPowerOff.PerformClick()
+        CloseMain(objFirst)
+
+        For Each strFile As String In {"onka.ini", "reserve.csv", "log.txt"}
+            Assert.True(File.Exists(Path.Combine(Application.StartupPath, strFile)), strFile)
+        Next
+        Dim strIni As String = File.ReadAllText(mstrIni)
+        For Each strSection As String In {"[WindowState]", "[WindowPosition]", "[Path]", "[Slice]", "[PowerManage]"}
+            Assert.Contains(strSection, strIni)
+        Next
+
+        Dim objSecond As MainForm = StartMain()
+        Try
+            Assert.Equal(New Rectangle(70, 60, 700, 450), objSecond.Bounds)
+            Assert.True(objSecond.MenuReserveExecPowerOff.Checked)
+            Assert.False(objSecond.MenuReserveExecNone.Checked)
+            Assert.Equal(CByte(1), objSecond.ReserveView.RecordQuality)
+        Finally
+            CloseMain(objSecond)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MissingWorkFolderFallsBackToDefault()
+        Dim strMissing As String = Path.Combine(NewFolder(), "gone")
+        File.WriteAllText(mstrIni, "[Path]" & vbCrLf & "WorkPath=" & strMissing & vbCrLf)
+        Dim objForm As MainForm = StartMain()
+        Try
+            Assert.Equal(My.Computer.FileSystem.SpecialDirectories.MyMusic & "\MyOnka\Work", objForm.ReserveView.TitleText)
+            Assert.False(Directory.Exists(strMissing))
+        Finally
+            CloseMain(objForm)
+        End Try
+    End Sub
+
+End Class
