@@ -2,8 +2,16 @@ Imports Dialogs
 
 ''' <summary>The start, the close and the settings in onka.ini, as the program joins them.</summary>
 Public Class MainFormTests
+    Implements IDisposable
 
     Private ReadOnly mstrIni As String = Application.StartupPath & "/onka.ini"
+
+    ''' <summary>The program keeps its files beside the exe, here the test host's folder.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each strFile As String In {"onka.ini", "reserve.csv", "log.txt"}
+            File.Delete(Path.Combine(Application.StartupPath, strFile))
+        Next
+    End Sub
 
     Private Shared Function StartMain() As MainForm
         Dim objForm As New MainForm()
@@ -20,10 +28,7 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub StartsAndSettingsSurviveCloseAndStart()
-        For Each strFile As String In {"onka.ini", "reserve.csv", "log.txt"}
-            File.Delete(Path.Combine(Application.StartupPath, strFile))
-        Next
-
+        Dispose()
         Dim objFirst As MainForm = StartMain()
         Assert.Equal("音華(オンカ)", objFirst.Text)
         Assert.Contains("音華起動しました", objFirst.LogView.LogListBox.Items(0).ToString())
