@@ -17,9 +17,9 @@ Friend Module Ui
     ''' <summary>
     ''' While the returned timer runs, every open dialog of another form than the test's own is
     ''' handed to the handler once; message boxes are recorded as "caption: text" and answered
-    ''' with the button whose text is given.
+    ''' with the given button (an OK box is answered OK whatever is given).
     ''' </summary>
-    Friend Function AnswerDialogs(ByVal seen As List(Of String), ByVal answer As String,
+    Friend Function AnswerDialogs(ByVal seen As List(Of String), ByVal answer As DialogResult,
                                   Optional ByVal handler As Action(Of Form) = Nothing) As Timer
         Dim objHandled As New HashSet(Of Form)
         Dim objTimer As New Timer With {.Interval = 50}
@@ -33,7 +33,7 @@ Friend Module Ui
                         ClickButton(objForm, answer)
                     ElseIf handler IsNot Nothing AndAlso objForm.Modal Then
                         objHandled.Add(objForm)
-                        handler(objForm)
+                        objForm.BeginInvoke(handler, objForm)
                     End If
                 Next
             End Sub
@@ -46,15 +46,10 @@ Friend Module Ui
             Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(objForm))))
     End Function
 
-    Private Sub ClickButton(ByVal objForm As Form, ByVal strText As String)
-        For Each objField In objForm.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-            Dim objButton As Button = TryCast(objField.GetValue(objForm), Button)
-            If objButton IsNot Nothing AndAlso objButton.Text.Contains(strText) Then
-                objButton.PerformClick()
-                Return
-            End If
-        Next
-        objForm.Close()
+    Private Sub ClickButton(ByVal objForm As Form, ByVal answer As DialogResult)
+        Dim objButtons As List(Of Button) = objForm.Controls.OfType(Of Button)().ToList()
+        Dim objButton As Button = If(objButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = answer.ToString()), objButtons.First())
+        objButton.PerformClick()
     End Sub
 
     ''' <summary>A 16-bit PCM WAV file made of the given samples.</summary>
