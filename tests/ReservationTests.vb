@@ -65,6 +65,7 @@ Public Class ReservationTests
         Add(Fill("週の番組", mdtDay, 21, 22, weekly:={}))
 
         Dim strRows As String()() = Rows()
+        Assert.True(mobjHost.Enabled)
         Assert.Equal(2, strRows.Length)
         Assert.Equal({"待機", mdtDay.ToString("yyyy年MM月dd日 (dddd)"), "09:00", "10:30", "朝の番組", "DATの音質[ステレオ]",
                       "無音を検出して分割する", "調節する", "MP3ファイルへ変換する", "削除する"}, strRows(0))

@@ -898,9 +898,9 @@ Partial Public Class ReserveForm
 
             If String.IsNullOrEmpty(strMessage) Then                      '重複していない場合
                 CreateFromField(objReserve)
-                ' The edit dialog is hidden only after a successful add. On overlap it stays open
+                ' The edit dialog is closed only after a successful add. On overlap it stays open
                 ' so the times can be adjusted.
-                MobjFrmSetReserve.Hide()
+                MobjFrmSetReserve.Close()
                 ReserveList.Refresh()
             Else
                 OverlapCheck(strMessage)                                  '重複している場合
@@ -948,7 +948,7 @@ Partial Public Class ReserveForm
                     CreateFromDB(MobjReserveDB.GetItem(intI))
                 Next
 
-                MobjFrmSetReserve.Hide()
+                MobjFrmSetReserve.Close()
                 ReserveList.Refresh()
             Else
 
@@ -999,8 +999,8 @@ Partial Public Class ReserveForm
 
         Try
             RaiseEvent ErrorOccurred(objException)                            'メインフォームにメッセージを通知
-            ' The edit form's error is forwarded before the form is hidden.
-            MobjFrmSetReserve.Hide()
+            ' The edit form's error is forwarded before the form is closed.
+            MobjFrmSetReserve.Close()
             ReserveList.Refresh()
         Catch ex As Exception
             RaiseEvent ErrorOccurred(ex)                                      'メインフォームにメッセージを通知

@@ -1062,8 +1062,9 @@ Friend Class MainForm
             Me.ReserveView.TitleText = Me.mGdtData.WorkPath
             Me.ReserveView.SourceText = Me.mGdtData.OutPath
 
-            ' Hidden rather than closed so the same instance can be shown again.
-            Me.MobjOption.Hide()
+            ' Closing a dialog shown with ShowDialog does not dispose it, so the same instance can be
+            ' shown again; unlike Hide, Close also re-enables the main window under Mono.
+            Me.MobjOption.Close()
 
         Catch ex As Exception
             Me.ExceptionProc(ex)
