@@ -1,37 +1,43 @@
-Imports AudioRecording
+Imports Dialogs
 
-''' <summary>After the work: the countdown and the power action, through ReserveForm.</summary>
+''' <summary>After the work: the countdown and the power action, through ReserveForm as MainForm joins it.</summary>
 Public Class PowerTests
+    Implements IDisposable
 
-    Private Shared Function RunAfterWork(ByVal objCountdown As Action(Of Form), ByVal lstLog As List(Of String)) As Integer
-        Dim intCompleted As Integer = 0
-        Using objHost As New Form
-            Dim objList As New ReserveForm With {.RecordQuality = 1}
-            AddHandler objList.Completed, Sub() intCompleted += 1
-            AddHandler objList.MessageRaised, Sub(m) lstLog.Add(m)
-            objHost.Controls.Add(objList)
-            objHost.Show()
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each strFile As String In {"onka.ini", "reserve.csv", "log.txt"}
+            File.Delete(Path.Combine(Application.StartupPath, strFile))
+        Next
+    End Sub
+
+    ''' <summary>Chooses 電源を切る, lets the work end and hands the countdown to the handler; returns the log.</summary>
+    Private Shared Function RunAfterWork(ByVal objCountdown As Action(Of Form)) As String()
+        Using objMain As New MainForm()
+            objMain.Show()
             Application.DoEvents()
+            objMain.MenuReserveExecPowerOff.PerformClick()
             Using AnswerDialogs(New List(Of String), DialogResult.OK, objCountdown)
-                objList.RefreshWorker.RunWorkerAsync()
-                Assert.True(PumpUntil(Function() Not objList.RefreshWorker.IsBusy, 20))
+                objMain.ReserveView.RefreshWorker.RunWorkerAsync()
+                Assert.True(PumpUntil(Function() Not objMain.ReserveView.RefreshWorker.IsBusy, 20))
             End Using
+            Return objMain.LogView.LogListBox.Items.Cast(Of String)().Select(Function(l) l.Substring(l.IndexOf("=> ") + 3)).ToArray()
         End Using
-        Return intCompleted
     End Function
 
     <Fact>
-    Public Sub AcceptedCountdownPowersOff()
+    Public Sub AcceptedCountdownSavesEverythingAndPowersOff()
         Dim strShown As String = Nothing
-        Dim lstLog As New List(Of String)
-        Assert.Equal(1, RunAfterWork(Sub(f) strShown = DirectCast(f, CountdownForm).MessageLabel.Text, lstLog))
+        Dim strLog As String() = RunAfterWork(Sub(f) strShown = DirectCast(f, AudioRecording.CountdownForm).MessageLabel.Text)
+
         Assert.Equal("10秒後にパワーオフを実行します", strShown)
-        Assert.Equal({"パソコンの電源を切ります"}, lstLog)
+        Assert.Equal({"音華起動しました", "パソコンの電源を切ります", "音華終了しました"}, strLog)
+        Assert.Contains("PowerManageMode=1", File.ReadAllText(Path.Combine(Application.StartupPath, "onka.ini")))
     End Sub
 
     <Fact>
     Public Sub CancelledCountdownDoesNothing()
-        Assert.Equal(0, RunAfterWork(Sub(f) DirectCast(f, CountdownForm).CancelButton.PerformClick(), New List(Of String)))
+        Assert.Equal({"音華起動しました", "パソコンの電源を切ります"},
+                     RunAfterWork(Sub(f) DirectCast(f, AudioRecording.CountdownForm).CancelButton.PerformClick()))
     End Sub
 
 End Class

@@ -93,7 +93,7 @@ Partial Module ShutdownHelper
             Dim tp As TokenPrivileges
             tp.PrivilegeCount = 1
             tp.Attributes = SE_PRIVILEGE_ENABLED
-            If Not LookupPrivilegeValue(Nothing, SE_SHUTDOWN_NAME, tp.Luid) Then
+            If Not LookupPrivilegeValue(String.Empty, SE_SHUTDOWN_NAME, tp.Luid) Then
                 Throw New System.ComponentModel.Win32Exception()
             End If
             If Not AdjustTokenPrivileges(hToken, False, tp, 0, IntPtr.Zero, IntPtr.Zero) Then
