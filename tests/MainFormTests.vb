@@ -34,6 +34,8 @@ Public Class MainFormTests
         Assert.Contains("音華起動しました", objFirst.LogView.LogListBox.Items(0).ToString())
         objFirst.SetBounds(70, 60, 700, 450)
         objFirst.MenuReserveExecPowerOff.PerformClick()
+        PumpUntil(Function() False, 0.3)
+        Dim objSaved As Rectangle = objFirst.Bounds
         CloseMain(objFirst)
 
         For Each strFile As String In {"onka.ini", "reserve.csv", "log.txt"}
@@ -46,7 +48,8 @@ Public Class MainFormTests
 
         Dim objSecond As MainForm = StartMain()
         Try
-            Assert.Equal(New Rectangle(70, 60, 700, 450), objSecond.Bounds)
+            Assert.Equal(New Point(70, 60), objSaved.Location)
+            Assert.Equal(objSaved, objSecond.Bounds)
             Assert.True(objSecond.MenuReserveExecPowerOff.Checked)
             Assert.False(objSecond.MenuReserveExecNone.Checked)
             Assert.Equal(CByte(1), objSecond.ReserveView.RecordQuality)

@@ -74,28 +74,33 @@ Public Class ReservationTests
 
     <Fact>
     Public Sub ChangeReplacesTheSelectedReservation()
-        Add(Fill("朝の番組", mdtDay, 9, 10))
-        mobjList.ReserveList.Items(0).Selected = True
-        Using AnswerDialogs(mlstSeen, DialogResult.OK, Fill("夜の番組", mdtDay, 9, 10))
+        For Each intHour As Integer In {9, 12, 15}
+            Add(Fill("番組" & intHour, mdtDay, intHour, intHour + 1))
+        Next
+        mobjList.ReserveList.Items(1).Selected = True
+        Using AnswerDialogs(mlstSeen, DialogResult.OK, Fill("夜の番組", mdtDay, 20, 21))
             mobjList.ShowChangeDialog()
         End Using
 
-        Assert.Equal({"夜の番組"}, Rows().Select(Function(r) r(4)))
+        Assert.Equal({"番組9", "番組15", "夜の番組"}, Rows().Select(Function(r) r(4)))
     End Sub
 
     <Fact>
     Public Sub DeleteAsksFirst()
-        Add(Fill("朝の番組", mdtDay, 9, 10))
+        For Each intHour As Integer In {9, 12, 15}
+            Add(Fill("番組" & intHour, mdtDay, intHour, intHour + 1))
+        Next
         mobjList.ReserveList.Items(0).Selected = True
+        mobjList.ReserveList.Items(1).Selected = True
         Using AnswerDialogs(mlstSeen, DialogResult.No)
             mobjList.DeleteSelected()
         End Using
-        Assert.Single(Rows())
+        Assert.Equal(3, Rows().Length)
         Using AnswerDialogs(mlstSeen, DialogResult.Yes)
             mobjList.DeleteSelected()
         End Using
 
-        Assert.Empty(Rows())
+        Assert.Equal({"番組15"}, Rows().Select(Function(r) r(4)))
         Assert.All(mlstSeen, Sub(s) Assert.StartsWith("予約削除: 予約を削除しますか?", s))
     End Sub
 

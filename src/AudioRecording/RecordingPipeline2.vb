@@ -100,6 +100,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
     Private m_bytStatus As Byte
     Private m_typTags As TrackTags = Nothing
     Private m_objTimer As System.Threading.Timer = Nothing
+    Private ReadOnly m_objTickLock As New Object
     Private WithEvents MobjWaveEffect As AudioProcessing.AudioFacade = Nothing
     Public Event MessageReceived As MessageHandler
     Public Event ProgressReceived As ProgressHandler
@@ -162,11 +163,14 @@ Friend Class RecordingPipeline2 : Implements IDisposable
 
             Me.P録音処理()
 
-            ' New ticks stop before the final status is raised, so a later tick cannot replace it
-            ' with a stage message.
+            ' New ticks stop, and a tick already running ends, before the final status is raised,
+            ' so a later tick cannot replace it with a stage message.
             If Me.m_objTimer IsNot Nothing Then
-                Me.m_objTimer.Dispose()
-                Me.m_objTimer = Nothing
+                SyncLock m_objTickLock
+                    Me.m_bytStage = PipelineStage.Idle
+                    Me.m_objTimer.Dispose()
+                    Me.m_objTimer = Nothing
+                End SyncLock
             End If
 
             ' Running is still set only when no stage failed and no cancel was requested. A failed
@@ -670,6 +674,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
 
     '■タイマー
     Private Sub L進捗通知(state As Object)
+        SyncLock m_objTickLock
         Try
             Dim strMessage As String
             ' Stages not listed here report nothing, including Idle, Starting and WaveDelete. The
@@ -698,6 +703,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
         Catch
 
         End Try
+        End SyncLock
     End Sub
 
     '■例外処理

@@ -922,7 +922,6 @@ Partial Public Class ReserveForm
     '******************************************************************************
     Private Sub BtnChangeReset(ByVal objReserve As TagHelpers.TagRecord) Handles MobjFrmSetReserve.ReserveUpdated
         Dim strMessage As String
-        Dim objListViewItem As ListViewItem
 
         Try
             ' The reservation being edited is removed first so that the overlap check does not
@@ -937,9 +936,8 @@ Partial Public Class ReserveForm
                 MobjReserveDB.ReserveUpdate(objReserve)
 
                 '== 全項目削除
-                For Each objListViewItem In ReserveList.Items
-                    ReserveList.Items.Remove(objListViewItem)
-                Next
+                ' Clear, not Remove inside For Each: removing from a live enumeration skips items.
+                ReserveList.Items.Clear()
 
                 '== すべてを更新する
                 For intI As Int32 = 1 To MobjReserveDB.Count

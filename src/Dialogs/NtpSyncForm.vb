@@ -37,7 +37,7 @@ Friend Class NtpSyncForm
 
     Private Declare Function SetLocalTime Lib "kernel32.dll" (ByRef lpSystemTime As SystemTime) As Boolean
 
-    Friend WithEvents ServerBox As New TextBox With {.Location = New Point(100, 12), .Size = New Size(220, 19), .Text = "ntp.nict.jp"}
+    Friend WithEvents ServerBox As New TextBox With {.Location = New Point(100, 12), .Size = New Size(220, 19)}
     Friend WithEvents SyncButton As New Button With {.Location = New Point(12, 44), .Size = New Size(150, 26), .Text = "日時を合わせる"}
     Friend WithEvents ResultLabel As New Label With {.Location = New Point(12, 80), .Size = New Size(308, 60)}
     Friend WithEvents CloseButton As New Button With {.Location = New Point(230, 146), .Size = New Size(90, 26), .Text = "閉じる", .DialogResult = DialogResult.Cancel}
