@@ -32,6 +32,7 @@ Public Class MainFormTests
         Dim objFirst As MainForm = StartMain()
         Assert.Equal("音華(オンカ)", objFirst.Text)
         Assert.Contains("音華起動しました", objFirst.LogView.LogListBox.Items(0).ToString())
+        Assert.True(PumpUntil(Function() objFirst.StatusBar.Panels(0).Text.StartsWith(Now.ToString("yyyy年MM月dd日")), 3))
         objFirst.SetBounds(70, 60, 700, 450)
         objFirst.MenuReserveExecPowerOff.PerformClick()
         PumpUntil(Function() False, 0.3)
