@@ -6,11 +6,8 @@ Public Class MainFormTests
 
     Private ReadOnly mstrIni As String = Application.StartupPath & "/onka.ini"
 
-    ''' <summary>The program keeps its files beside the exe, here the test host's folder.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each strFile As String In {"onka.ini", "reserve.csv", "log.txt"}
-            File.Delete(Path.Combine(Application.StartupPath, strFile))
-        Next
+        RemoveProgramFiles()
     End Sub
 
     Private Shared Function StartMain() As MainForm

@@ -15,9 +15,7 @@ Public Class OptionsTests
     Public Sub Dispose() Implements IDisposable.Dispose
         mobjMain.Close()
         mobjMain.Dispose()
-        For Each strFile As String In {"onka.ini", "reserve.csv", "log.txt"}
-            File.Delete(Path.Combine(Application.StartupPath, strFile))
-        Next
+        RemoveProgramFiles()
     End Sub
 
     ''' <summary>Opens the options as the menu does, enters the folders and presses OK, then closes it.</summary>

@@ -5,9 +5,7 @@ Public Class PowerTests
     Implements IDisposable
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each strFile As String In {"onka.ini", "reserve.csv", "log.txt"}
-            File.Delete(Path.Combine(Application.StartupPath, strFile))
-        Next
+        RemoveProgramFiles()
     End Sub
 
     ''' <summary>Chooses 電源を切る, lets the work end and hands the countdown to the handler; returns the log.</summary>

@@ -54,6 +54,13 @@ Public Class ReservationTests
         End Using
     End Sub
 
+    ''' <summary>Adds 番組9, 番組12 and 番組15 on mdtDay.</summary>
+    Private Sub AddThree()
+        For Each intHour As Integer In {9, 12, 15}
+            Add(Fill("番組" & intHour, mdtDay, intHour, intHour + 1))
+        Next
+    End Sub
+
     Private Function Rows() As String()()
         Return mobjList.ReserveList.Items.Cast(Of ListViewItem)().
             Select(Function(r) r.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Take(10).Select(Function(c) c.Text).ToArray()).ToArray()
@@ -74,9 +81,7 @@ Public Class ReservationTests
 
     <Fact>
     Public Sub ChangeReplacesTheSelectedReservation()
-        For Each intHour As Integer In {9, 12, 15}
-            Add(Fill("番組" & intHour, mdtDay, intHour, intHour + 1))
-        Next
+        AddThree()
         mobjList.ReserveList.Items(1).Selected = True
         Using AnswerDialogs(mlstSeen, DialogResult.OK, Fill("夜の番組", mdtDay, 20, 21))
             mobjList.ShowChangeDialog()
@@ -87,9 +92,7 @@ Public Class ReservationTests
 
     <Fact>
     Public Sub DeleteAsksFirst()
-        For Each intHour As Integer In {9, 12, 15}
-            Add(Fill("番組" & intHour, mdtDay, intHour, intHour + 1))
-        Next
+        AddThree()
         mobjList.ReserveList.Items(0).Selected = True
         mobjList.ReserveList.Items(1).Selected = True
         Using AnswerDialogs(mlstSeen, DialogResult.No)

@@ -52,6 +52,13 @@ Friend Module Ui
         objButton.PerformClick()
     End Sub
 
+    ''' <summary>The program keeps its files beside the exe, here the test host's folder.</summary>
+    Friend Sub RemoveProgramFiles()
+        For Each strFile As String In {"onka.ini", "reserve.csv", "log.txt"}
+            File.Delete(Path.Combine(Application.StartupPath, strFile))
+        Next
+    End Sub
+
     ''' <summary>A 16-bit PCM WAV file made of the given samples.</summary>
     Friend Sub WriteWave(ByVal path As String, ByVal rate As Integer, ByVal channels As Integer, ByVal samples As Short())
         Using objWriter As New NAudio.Wave.WaveFileWriter(path, New NAudio.Wave.WaveFormat(rate, 16, channels))

@@ -1229,17 +1229,23 @@ Partial Public Class ReserveForm
                 Exit Sub
             End If
 
+            Dim intAction As CountdownForm.PowerAction
             Select Case MbytRecordQuality
                 Case PowerOff
                     RaiseEvent MessageRaised(MsgPowerOff)
-                    Me.Invoke(New Action(Of CountdownForm.PowerAction)(AddressOf ExecPower), CountdownForm.PowerAction.PowerOff)
+                    intAction = CountdownForm.PowerAction.PowerOff
                 Case PowerStandby
                     RaiseEvent MessageRaised(MsgStandby)
-                    Me.Invoke(New Action(Of CountdownForm.PowerAction)(AddressOf ExecPower), CountdownForm.PowerAction.Standby)
+                    intAction = CountdownForm.PowerAction.Standby
                 Case PowerHibernate
                     RaiseEvent MessageRaised(MsgHibernate)
-                    Me.Invoke(New Action(Of CountdownForm.PowerAction)(AddressOf ExecPower), CountdownForm.PowerAction.Hibernate)
+                    intAction = CountdownForm.PowerAction.Hibernate
+                Case Else
+                    Exit Sub
             End Select
+
+            ' The countdown is a modal form, so it is shown on the UI thread.
+            Me.Invoke(New Action(Of CountdownForm.PowerAction)(AddressOf ExecPower), intAction)
 
         Catch ex As Exception
             RaiseEvent ErrorOccurred(ex)

@@ -143,8 +143,8 @@ Partial Public Class Mp3Converter
     End Sub
 
     Private Sub class_terminate()
-        ' A running Encode stops, as Cancel does.
-        mAbort = True
+        ' A running Encode stops.
+        Cancel()
     End Sub
 
     Public Sub New()
