@@ -1,3 +1,4 @@
+Imports AudioRecording
 Imports Dialogs
 
 ''' <summary>The start, the close and the settings in onka.ini, as the program joins them.</summary>
@@ -67,6 +68,25 @@ Public Class MainFormTests
         Finally
             CloseMain(objForm)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWhileRecordingAsksThenEndsWithoutErrorBoxes()
+        File.WriteAllText(mstrIni, "[Path]" & vbCrLf & "WorkPath=" & NewFolder() & vbCrLf)
+        Dim objList As New ReservationList
+        objList.ReserveUpdate(New TagHelpers.TagRecord With {.Name = "録音中の番組", .Label = Guid.NewGuid().ToString(),
+                              .StartDate = Now.AddMinutes(-1), .EndDate = Now.AddMinutes(10)})
+        objList.SaveToFile(Path.Combine(Application.StartupPath, "reserve.csv"))
+        Dim objForm As MainForm = StartMain()
+        Assert.True(PumpUntil(Function() objForm.ReserveView.IsRecording(), 20))
+
+        Dim lstSeen As New List(Of String)
+        Using AnswerDialogs(lstSeen, DialogResult.Yes)
+            CloseMain(objForm)
+            PumpUntil(Function() False, 3)
+        End Using
+        Assert.Equal(1, lstSeen.Count)
+        Assert.StartsWith("終了確認: 録音/編集中です。終了しますか?", lstSeen(0))
     End Sub
 
 End Class

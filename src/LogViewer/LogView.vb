@@ -126,10 +126,11 @@ Partial Public Class LogView
 #Region "ログ表示"
     ''' <summary>
     ''' Adds one dated line on the UI thread, keeps at most C_MAX_LISTCOUNT lines and shows the
-    ''' newest.
+    ''' newest. Once the list box has no window handle (the form has closed), the line is added
+    ''' directly.
     ''' </summary>
     Private Sub WriteMessage(ByVal strMessage As String)
-        If Me.LogListBox.InvokeRequired Then
+        If Me.LogListBox.InvokeRequired AndAlso Me.LogListBox.IsHandleCreated Then
             Me.LogListBox.Invoke(New LogMessageHandler(AddressOf WriteMessage), strMessage)
             Exit Sub
         End If
