@@ -14,7 +14,8 @@ Public Class ProcessingTests
 
     <Fact>
     Public Sub SplitsOnSilenceAdjustsVolumeEncodesMp3AndWritesThePlaylist()
-        Dim strWork As String = NewFolder()
+        ' The work folder's name holds the tmp- prefix that volume adjustment gives its files.
+        Dim strWork As String = Directory.CreateDirectory(Path.Combine(NewFolder(), "tmp-work")).FullName
         Dim strOut As String = NewFolder()
         Dim strWave As String = Path.Combine(strWork, "rec.wav")
         WriteWave(strWave, 44100, 1, Tone(44100, 1, 4000).Concat(Silence(44100, 2)).Concat(Tone(44100, 1, 4000)).ToArray())
@@ -43,6 +44,7 @@ Public Class ProcessingTests
         Dim strLong As String = Path.Combine(strFolder, "long.wav")
         WriteWave(strShort, 8000, 1, Tone(8000, 0.5, 4000).Concat(Silence(8000, 0.8)).Concat(Tone(8000, 0.5, 4000)).ToArray())
         WriteWave(strLong, 8000, 2, Tone(8000, 0.5, 4000).Concat(Silence(8000, 2.4)).Concat(Tone(8000, 0.5, 4000)).ToArray())
+        AppendChunk(strLong)
 
         Using objSplitter As New AudioProcessing.WaveSplitter()
             Assert.Equal({strShort}, objSplitter.SplitOnSilence(strShort, 1.0F, 2).Cast(Of String)())
@@ -66,12 +68,45 @@ Public Class ProcessingTests
             Assert.Equal(New Short() {0, 1000, -2000, 500, -32768}, ReadSamples(strOut))
 
             WriteWave(strIn, 8000, 2, {0, 1000, -4000, 2000})
+            AppendChunk(strIn)
             objSplitter.NormalizeFile(strIn, strOut)
             Assert.Equal(New Short() {0, 8192, -32767, 16384}, ReadSamples(strOut))
 
             WriteWave(strIn, 8000, 1, {0, 0, 0})
             objSplitter.NormalizeFile(strIn, strOut)
             Assert.Equal(New Short() {0, 0, 0}, ReadSamples(strOut))
+
+            Using objWriter As New WaveFileWriter(strIn, New WaveFormat(8000, 8, 1))
+                objWriter.Write(New Byte() {128, 128, 128}, 0, 3)
+            End Using
+            objSplitter.NormalizeFile(strIn, strOut)
+            Assert.Equal(New Byte() {128, 128, 128}, File.ReadAllBytes(strOut).Skip(44))
+
+            ' A data chunk that declares more bytes than the file holds.
+            WriteWave(strIn, 8000, 1, {})
+            Dim bytHeader As Byte() = File.ReadAllBytes(strIn)
+            BitConverter.GetBytes(1000).CopyTo(bytHeader, bytHeader.Length - 4)
+            File.WriteAllBytes(strIn, bytHeader)
+            Assert.True(Threading.Tasks.Task.Run(Sub() objSplitter.NormalizeFile(strIn, strOut)).Wait(10000))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StopDuringThePeakScanLeavesTheSplitterIdle()
+        Dim strIn As String = Path.Combine(NewFolder(), "long.wav")
+        Dim strOut As String = strIn & ".out.wav"
+        WriteWave(strIn, 8000, 1, Enumerable.Repeat(CShort(1000), 8000000).ToArray())
+        Using objSplitter As New AudioProcessing.WaveSplitter()
+            Dim intStopped As Integer = 0
+            AddHandler objSplitter.Completed, Sub() intStopped += 1
+            Dim objRun As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub() objSplitter.NormalizeFile(strIn, strOut))
+            Assert.True(PumpUntil(Function() objSplitter.Progress > 0))
+            objSplitter.RequestStop()
+            Assert.True(objRun.Wait(10000))
+
+            Assert.Equal(1, intStopped)
+            Assert.False(File.Exists(strOut))
+            Assert.False(objSplitter.IsBusy)
         End Using
     End Sub
 
@@ -100,6 +135,13 @@ Public Class ProcessingTests
         End Using
         Return lstFrames
     End Function
+
+    ''' <summary>Adds a LIST chunk after the sample data, as tagging programs do.</summary>
+    Private Shared Sub AppendChunk(ByVal strPath As String)
+        Dim bytFile As Byte() = File.ReadAllBytes(strPath).Concat(New Byte() {76, 73, 83, 84, 4, 0, 0, 0, 255, 127, 1, 128}).ToArray()
+        BitConverter.GetBytes(bytFile.Length - 8).CopyTo(bytFile, 4)
+        File.WriteAllBytes(strPath, bytFile)
+    End Sub
 
     Private Shared Function ReadSamples(ByVal strPath As String) As Short()
         Using objReader As New WaveFileReader(strPath)

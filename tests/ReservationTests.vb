@@ -83,11 +83,13 @@ Public Class ReservationTests
     Public Sub ChangeReplacesTheSelectedReservation()
         AddThree()
         mobjList.ReserveList.Items(1).Selected = True
+        Dim strKey As String = mobjList.ReserveList.Items(1).SubItems(10).Text
         Using AnswerDialogs(mlstSeen, DialogResult.OK, Fill("夜の番組", mdtDay, 20, 21))
             mobjList.ShowChangeDialog()
         End Using
 
         Assert.Equal({"番組9", "番組15", "夜の番組"}, Rows().Select(Function(r) r(4)))
+        Assert.Equal(strKey, mobjList.ReserveList.Items(2).SubItems(10).Text)
     End Sub
 
     <Fact>
@@ -115,13 +117,15 @@ Public Class ReservationTests
         Assert.True(mobjList.IsValidReserve(strFile))
 
         Using objHost As New Form
-            Dim objRestarted As New ReserveForm
+            Dim objGiven As New ReservationList
+            Dim objRestarted As New ReserveForm(objGiven)
             objHost.Controls.Add(objRestarted)
             objHost.Show()
             Application.DoEvents()
             objRestarted.LoadReserves(strFile)
             Assert.Equal(mobjList.ReserveList.Items.Cast(Of ListViewItem)().Select(Function(r) String.Join("|", r.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(c) c.Text))),
                          objRestarted.ReserveList.Items.Cast(Of ListViewItem)().Select(Function(r) String.Join("|", r.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(c) c.Text))))
+            Assert.Equal(2, objGiven.Count)
         End Using
     End Sub
 

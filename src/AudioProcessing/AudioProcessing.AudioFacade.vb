@@ -21,7 +21,7 @@ Namespace AudioProcessing
         Private WithEvents MobjEffect As WaveSplitter
         Private WithEvents MobjEncode As Mp3Encoder.Mp3Converter = Nothing
         '処理中のファイルに対するピークメーター
-        Private Shared mfltPeak As Single = 0
+        Private mfltPeak As Single = 0
         Private mblnDisposed As Boolean = False
 #End Region
 #Region "メソッド"
@@ -31,7 +31,7 @@ Namespace AudioProcessing
         ''' converts, otherwise 0. The splitter is checked first.
         ''' </summary>
         Public Function GetLevel() As Single
-            ' The shared value is reset on each call, so a reading left by an earlier call is not
+            ' The value is reset on each call, so a reading left by an earlier call is not
             ' returned when neither component is working.
             mfltPeak = 0
             Try

@@ -86,7 +86,7 @@ Partial Friend Class WaveSplitter
 
 #Region " 公開定数の定義 "
 
-    Private Const _coefHalf As Single = 2.55 ' 255 / 100
+    Private Const _coefHalf As Single = 1.27 ' 127 / 100
     Private Const _coefFull As Single = 327.67 ' 32767 / 100
 
 #End Region
@@ -267,7 +267,9 @@ Partial Friend Class WaveSplitter
             _totalCnt = totalCnt * 2
 
             Do
-                readCnt = sReader.Read(readBuffer, 0, _cntReadBufferSize)
+                ' Reads stop at the end of the data chunk, so a chunk after it is not taken as
+                ' samples.
+                readCnt = sReader.Read(readBuffer, 0, CInt(Math.Min(_cntReadBufferSize, totalCnt - processCnt)))
 
                 If readCnt > 0 Then
                     sliceCnt = 0
@@ -323,7 +325,7 @@ Partial Friend Class WaveSplitter
                 processCnt += sliceCnt
                 _processCnt += sliceCnt
 
-            Loop While processCnt < totalCnt And Not _processFlg
+            Loop While readCnt > 0 And processCnt < totalCnt And Not _processFlg
 
             ' A stop during the peak scan leaves before any destination file is created.
             If _processFlg Then
@@ -353,6 +355,7 @@ Partial Friend Class WaveSplitter
 
                 RaiseEvent Completed()
 
+                _processing = False
                 Exit Sub
             Else
 
@@ -372,7 +375,7 @@ Partial Friend Class WaveSplitter
                 processCnt = 0
 
                 Do
-                    readCnt = sReader.Read(readBuffer, 0, _cntReadBufferSize)
+                    readCnt = sReader.Read(readBuffer, 0, CInt(Math.Min(_cntReadBufferSize, totalCnt - processCnt)))
 
                     If readCnt > 0 Then
                         sliceCnt = 0
@@ -565,7 +568,9 @@ Partial Friend Class WaveSplitter
             dCount = 0
 
             Do
-                readCnt = sReader.Read(readBuffer, 0, _cntReadBufferSize)
+                ' Reads stop at the end of the data chunk, so a chunk after it stays out of the
+                ' last segment.
+                readCnt = sReader.Read(readBuffer, 0, CInt(Math.Min(_cntReadBufferSize, totalCnt - processCnt)))
 
                 If readCnt > 0 Then
                     blockPos = 0
@@ -595,6 +600,7 @@ Partial Friend Class WaveSplitter
                                     _ext)
 
                             dFileInfo = New System.IO.FileInfo(dFilePath)
+                            dFileInfo.Delete()
                             dStream = dFileInfo.OpenWrite
                             dWriter = New System.IO.BinaryWriter(dStream)
 
@@ -602,9 +608,10 @@ Partial Friend Class WaveSplitter
 
                             WriteHeader(dWriter, header)
 
-                            ' The next write from this buffer starts at the cut frame.
+                            ' The next write from this buffer starts at the cut frame, the first
+                            ' frame counted in the new segment.
                             blockPos = sliceCnt
-                            currentPos = 0
+                            currentPos = modeRecord
                         Else
                             currentPos += modeRecord
                         End If
@@ -752,7 +759,7 @@ Partial Friend Class WaveSplitter
             If header.BitsPerSample = _cntBitPerSampleHalf And header.Channels = _cntChannelHalfMono Then
                 modeRecord = _cntSampleParChannelHalfMono
                 modeCut = 0
-                ' Converts the 0–100 percentage into a sample threshold. For example, 20 gives 51
+                ' Converts the 0–100 percentage into a sample threshold. For example, 20 gives 25
                 ' for 8-bit and 10 gives 3277 for 16-bit.
                 cutOfValue = CShort(minCutOfRate * _coefHalf)
             ElseIf header.BitsPerSample = _cntBitPerSampleHalf And header.Channels = _cntChannelFullStereo Then
@@ -804,7 +811,9 @@ Partial Friend Class WaveSplitter
             writeSize = 0
 
             Do
-                readCnt = sReader.Read(readBuffer, 0, _cntReadBufferSize)
+                ' Reads stop at the end of the data chunk, so a chunk after it stays out of the
+                ' last segment.
+                readCnt = sReader.Read(readBuffer, 0, CInt(Math.Min(_cntReadBufferSize, totalCnt - processCnt)))
 
                 If readCnt > 0 Then
                     blockPos = 0
@@ -818,10 +827,9 @@ Partial Friend Class WaveSplitter
                             Case 1
                                 zeroL = CShort(ReadByte(readBuffer, sliceCnt)) - _centerSampleHalf
                                 zeroR = CShort(ReadByte(readBuffer, sliceCnt + 1)) - _centerSampleHalf
-                                ' This is a bitwise Or of the two magnitudes. The result is never
-                                ' below the larger one, so a frame counts as sound whenever either
-                                ' channel passes the threshold.
-                                maxSub = Math.Abs(zeroL) Or Math.Abs(zeroR)
+                                ' The larger of the two magnitudes, so a frame counts as sound
+                                ' whenever either channel passes the threshold.
+                                maxSub = Math.Max(Math.Abs(zeroL), Math.Abs(zeroR))
                             Case 2
                                 zeroMono = ReadShort(readBuffer, sliceCnt)
                                 If zeroMono = -32768 Then
@@ -837,7 +845,7 @@ Partial Friend Class WaveSplitter
                                 If zeroR = -32768 Then
                                     zeroR += 1
                                 End If
-                                maxSub = Math.Abs(zeroL) Or Math.Abs(zeroR)
+                                maxSub = Math.Max(Math.Abs(zeroL), Math.Abs(zeroR))
                         End Select
 
                         ' currentPos counts the bytes of the current run of quiet frames. Only a
@@ -1217,6 +1225,11 @@ Partial Friend Class WaveSplitter
     Private Shared Function CalcHalf(ByVal src As Byte, ByVal max As Byte) As Byte
 
         Dim dst As Short
+
+        ' A silent file (peak 0) keeps its samples, as in CalcFull.
+        If max = 0 Then
+            Return src
+        End If
 
         Try
             ' A centre sample at max 128 skips scaling. dst stays 0, so 128 is returned, the same

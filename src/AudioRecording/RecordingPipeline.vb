@@ -240,8 +240,11 @@ Namespace AudioRecording
         Friend Sub PushCurrent()
             Try
 
-                ' The record loop picks this up within about 500 ms once the recorder is idle.
-                mobjRestartStack.Push(mobjDictionary)
+                ' The record loop picks this up within about 500 ms once the recorder is idle. The
+                ' lock keeps this push apart from the loop's pop on its pool thread.
+                SyncLock mobjRestartStack
+                    mobjRestartStack.Push(mobjDictionary)
+                End SyncLock
 
             Catch ex As System.Exception
                 '   ログ
@@ -358,7 +361,11 @@ Namespace AudioRecording
         Private Sub RecThread_CompletedRaised(objItem As TrackTags) Handles MobjRecThread.CompletedRaised
             Try
 
-                mobjConvertStack.Push(objItem)
+                ' Raised on the record loop's thread, so the push is locked against the convert
+                ' loop's pop.
+                SyncLock mobjConvertStack
+                    mobjConvertStack.Push(objItem)
+                End SyncLock
 
             Catch ex As System.Exception
                 '   ログ
@@ -526,7 +533,12 @@ Namespace AudioRecording
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
                 Else
-                    MobjRecThread.Start(mobjRestartStack.Pop())
+                    ' Only the pop is locked: Start records until the end time.
+                    Dim objItem As TrackTags
+                    SyncLock mobjRestartStack
+                        objItem = mobjRestartStack.Pop()
+                    End SyncLock
+                    MobjRecThread.Start(objItem)
                 End If
             Loop While mbolRecLoop
         End Sub
@@ -539,7 +551,11 @@ Namespace AudioRecording
                 Else
                     ' The same rule applies here: a new job starts only when the converter is
                     ' idle.
-                    MobjCnvThread.RunJob(mobjConvertStack.Pop())
+                    Dim objItem As TrackTags
+                    SyncLock mobjConvertStack
+                        objItem = mobjConvertStack.Pop()
+                    End SyncLock
+                    MobjCnvThread.RunJob(objItem)
                     If mobjConvertStack.Count = 0 Then
                         ' Raised on the pool thread, so form handlers must marshal to the UI
                         ' thread. It fires each time a handoff leaves the stack empty.

@@ -580,9 +580,9 @@ Friend Class RecordingPipeline2 : Implements IDisposable
                 End If
 
                 Dim strNewName As String
-                ' Replace removes every occurrence of tmp- in the whole path, not only the prefix.
-                ' Files without the prefix keep their name.
-                strNewName = New System.Text.StringBuilder(strOldName).Replace(c_strTmp, String.Empty).ToString
+                ' Replace removes every occurrence of tmp- in the file name, not in the folders
+                ' above it. Files without the prefix keep their name.
+                strNewName = New System.Text.StringBuilder(strOldName).Replace(c_strTmp, String.Empty, strOldName.Length - IO.Path.GetFileName(strOldName).Length, IO.Path.GetFileName(strOldName).Length).ToString
                 RaiseEvent MessageReceived(c_str変更前 & strOldName)
                 RaiseEvent MessageReceived(c_str変更後 & strNewName)
 

@@ -214,7 +214,8 @@ Friend Class ReserveEditForm
 
             m_bytFlgDispMode = C_FLG_MODE_UPDATE
 
-            m_objReserve.Label = System.Guid.NewGuid.ToString
+            ' The changed reservation keeps its key, so it replaces the stored one.
+            m_objReserve.Label = objReserve.Label
 
             Me.Text = C_MSG_UPDATE
 
@@ -424,12 +425,12 @@ Friend Class ReserveEditForm
                 If OneDayOption.Checked = True Then '1回のみ
 
                     .Index = 0
-                    ' Date and time are joined and parsed as a whole. An end earlier than the
-                    ' start means the recording runs past midnight, so the end moves to the next
-                    ' day. Example: on one date, 23:30 to 1:00 ends at 1:00 the following day, a
+                    ' Date and time are joined with a space and parsed as a whole. An end earlier
+                    ' than the start means the recording runs past midnight, so the end moves to the
+                    ' next day. Example: on one date, 23:30 to 1:00 ends at 1:00 the following day, a
                     ' 90-minute recording.
-                    .StartDate = CDate(DatePicker.Value.ToLongDateString & strTimeBegin)
-                    .EndDate = CDate(DatePicker.Value.ToLongDateString & strTimeEnd)
+                    .StartDate = CDate(DatePicker.Value.ToLongDateString & " " & strTimeBegin)
+                    .EndDate = CDate(DatePicker.Value.ToLongDateString & " " & strTimeEnd)
                     If .EndDate < .StartDate Then
                         .EndDate = .EndDate.AddDays(1)
                     End If

@@ -148,7 +148,7 @@ Partial Public Class ReserveForm
     End Sub
 
     Public Sub New(ByVal objReserveDB As ReservationList)
-        MyBase.New()
+        Me.New()
         MobjReserveDB = objReserveDB
     End Sub
 #End Region
@@ -828,10 +828,10 @@ Partial Public Class ReserveForm
 
         Try
             ' The pipeline, reservation list and edit form are created here, not in the
-            ' constructor. Until Load runs they are Nothing, and calls into them end in
-            ' ErrorOccurred.
+            ' constructor; a reservation list handed to the constructor is kept. Until Load runs
+            ' they are Nothing, and calls into them end in ErrorOccurred.
             MobjTask = New RecordingPipeline
-            MobjReserveDB = New ReservationList
+            If MobjReserveDB Is Nothing Then MobjReserveDB = New ReservationList
             MobjFrmSetReserve = New ReserveEditForm
             MstrQuality(Radio1) = StrRadio1
             MstrQuality(Radio2) = StrRadio2

@@ -16,7 +16,7 @@ Partial Module ShutdownHelper
         Force = 4
         PowerOff = 8
         ForceIfHung = 16
-        QuickResolve = 64
+        QuickResolve = 32
     End Enum
 
     ''' <summary>

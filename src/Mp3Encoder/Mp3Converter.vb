@@ -33,13 +33,13 @@ Partial Public Class Mp3Converter
     ''' wavデータ長さ
     ''' </summary>
     ''' <remarks></remarks>
-    Private Shared sWaveDataLen As Long = 0
+    Private sWaveDataLen As Long = 0
 
     ''' <summary>
     ''' 進捗状況(0 - 100)
     ''' </summary>
     ''' <remarks></remarks>
-    Private Shared sProgress As Single = 0.0F
+    Private sProgress As Single = 0.0F
 
     Private mIsStop As Boolean
 
@@ -127,7 +127,7 @@ Partial Public Class Mp3Converter
         End Try
     End Sub
 
-    Private Shared Sub Writer_OnProgress(sender As Object, inBytes As Long, outBytes As Long, finished As Boolean)
+    Private Sub Writer_OnProgress(sender As Object, inBytes As Long, outBytes As Long, finished As Boolean)
         Try
 
             ' VB "/" divides as Double. Example: 250,000 of 1,000,000 bytes gives 25.
