@@ -28,7 +28,7 @@ Public Class ViewTests
         Dim strSecond As String = NewFolder()
         File.WriteAllText(Path.Combine(strSecond, "b.mp3"), "x")
 
-        Using objView As New a.FileView With {.RootFolder = strFirst}
+        Using objView As New FileViewer.FileView With {.RootFolder = strFirst}
             objView.DisplayDisk()
             Assert.Equal({"番組|", "a.wav|2,000"}, objView.FileList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text & "|" & i.SubItems(1).Text))
             objView.RootFolder = strSecond

@@ -50,7 +50,7 @@ Partial Friend Class MainForm
     Friend WithEvents MenuReserveExecPowerOff As System.Windows.Forms.MenuItem
     Friend WithEvents MenuReserveExecStandby As System.Windows.Forms.MenuItem
     Friend WithEvents MenuReserveExecHibernation As System.Windows.Forms.MenuItem
-    Friend WithEvents FileView As a.FileView
+    Friend WithEvents FileView As FileViewer.FileView
     Friend WithEvents ReserveView As AudioRecording.ReserveForm
     Friend WithEvents LogView As LogViewer.LogView
     Friend WithEvents BottomPanel As System.Windows.Forms.Panel
@@ -108,7 +108,7 @@ Partial Friend Class MainForm
         Me.StatusPanel = New System.Windows.Forms.StatusBarPanel
         Me.SyncWorker = New System.ComponentModel.BackgroundWorker
         Me.ReserveView = New AudioRecording.ReserveForm
-        Me.FileView = New a.FileView
+        Me.FileView = New FileViewer.FileView
         Me.LogView = New LogViewer.LogView
         Me.LeftPanel.SuspendLayout()
         Me.RightPanel.SuspendLayout()

@@ -83,18 +83,18 @@ Partial Class NetworkBuffer
         Dim net2 As Short = Net.IPAddress.NetworkToHostOrder(int2)
         ' The fraction is unsigned. Bytes 00 01 80 00 give 1 + 32768/65536 = 1.5, and FF FF 80 00
         ' give -1 + 0.5 = -0.5.
-        Return CDbl(net1) + CDbl(ByteSize2FromFloat(net2)) / CDbl(65536)
+        Return net1 + Ushort2FromShort(net2) / 65536
     End Function
 
     '''<summary>
     '''Float型書き込み
     '''</summary>
     '''<remarks></remarks>
-    Public Sub WriteFixed16(ByVal idx As Integer, ByVal sngValue As Double)
+    Public Sub WriteFixed16(ByVal idx As Integer, ByVal dblValue As Double)
         ' Floor keeps the fraction non-negative. -0.5 becomes integer -1 and fraction 32768, which
         ' reads back as -0.5. Extra precision is truncated.
-        Dim fW As Double = Math.Floor(sngValue)
-        Dim fR As Double = Math.Floor((sngValue - fW) * 65536)
+        Dim fW As Double = Math.Floor(dblValue)
+        Dim fR As Double = Math.Floor((dblValue - fW) * 65536)
         ' Integer parts outside -32768..32767 throw OverflowException, which is not caught here.
         Dim net1 As Short = CShort(fW)
         Dim net2 As Short = Short2FromUshort(CInt(fR))
@@ -117,16 +117,16 @@ Partial Class NetworkBuffer
 
         ' Both halves are unsigned, so the range is 0 up to just under 65536. Bytes 00 02 40 00
         ' give 2.25.
-        Return CDbl(ByteSize2FromFloat(net1)) + CDbl(ByteSize2FromFloat(net2)) / CDbl(65536)
+        Return Ushort2FromShort(net1) + Ushort2FromShort(net2) / 65536
     End Function
 
     '''<summary>
     '''Float-U型書き込み
     '''</summary>
     '''<remarks></remarks>
-    Public Sub WriteUFixed16(ByVal idx As Integer, ByVal sngValue As Double)
-        Dim fW As Double = Math.Floor(sngValue)
-        Dim fR As Double = Math.Floor((sngValue - fW) * 65536)
+    Public Sub WriteUFixed16(ByVal idx As Integer, ByVal dblValue As Double)
+        Dim fW As Double = Math.Floor(dblValue)
+        Dim fR As Double = Math.Floor((dblValue - fW) * 65536)
         ' For integer parts above 65535, the helper's conversion throws and it returns 0.
         Dim net1 As Short = Short2FromUshort(CInt(fW))
         Dim net2 As Short = Short2FromUshort(CInt(fR))
@@ -148,20 +148,20 @@ Partial Class NetworkBuffer
         Dim net1 As Integer = Net.IPAddress.NetworkToHostOrder(int1)
         Dim net2 As Integer = Net.IPAddress.NetworkToHostOrder(int2)
 
-        Return CDbl(ByteSize4FromFloat(net1)) + CDbl(ByteSize4FromFloat(net2)) / CDbl(4294967296)
+        Return Uint4FromInt(net1) + Uint4FromInt(net2) / 4294967296
     End Function
 
     '''<summary>
     '''Float-W型書き込み
     '''</summary>
     '''<remarks></remarks>
-    Public Sub WriteUFixed32(ByVal idx As Integer, ByVal sngValue As Double)
-        Dim fW As Double = Math.Floor(sngValue)
+    Public Sub WriteUFixed32(ByVal idx As Integer, ByVal dblValue As Double)
+        Dim fW As Double = Math.Floor(dblValue)
         ' The fraction is at most 4294967295 and is wrapped into a signed Integer with the same
         ' bits.
-        Dim fR As Double = Math.Floor((sngValue - fW) * 4294967296)
-        Dim net1 As Integer = Uint4FromFloat(CLng(fW))
-        Dim net2 As Integer = Uint4FromFloat(CLng(fR))
+        Dim fR As Double = Math.Floor((dblValue - fW) * 4294967296)
+        Dim net1 As Integer = Int4FromUint(CLng(fW))
+        Dim net2 As Integer = Int4FromUint(CLng(fR))
         Dim int1 As Integer = Net.IPAddress.HostToNetworkOrder(net1)
         Dim int2 As Integer = Net.IPAddress.HostToNetworkOrder(net2)
         Array.Copy(BitConverter.GetBytes(int1), 0, Data, idx, 4)
@@ -218,31 +218,31 @@ Partial Class NetworkBuffer
 
 
     '''<summary>
-    '''Float用4バイトへのコンバート
+    '''2バイトへのコンバート(2バイト符号なし)
     '''</summary>
     '''<param name="short1">コンバート元の値</param>
     '''<returns>コンバート後の値</returns>
     '''<remarks></remarks>
-    Private Shared Function ByteSize2FromFloat(ByVal short1 As Short) As Integer
+    Private Shared Function Ushort2FromShort(ByVal short1 As Short) As Integer
         Try
             If short1 < 0 Then
                 ' Short plus UShort widens to Integer, so this cannot overflow. -25536 becomes
                 ' 40000.
-                Return CInt(short1 + UShort.MaxValue + 1)
+                Return short1 + UShort.MaxValue + 1
             End If
-            Return CInt(short1)
+            Return short1
         Catch
         End Try
     End Function
 
 
     '''<summary>
-    '''4バイトへのコンバート(4バイト符号なし)
+    '''4バイトへのコンバート(符号付き)
     '''</summary>
     '''<param name="long1">コンバート元の値</param>
     '''<returns>コンバート結果の値</returns>
     '''<remarks></remarks>
-    Private Shared Function Uint4FromFloat(ByVal long1 As Long) As Integer
+    Private Shared Function Int4FromUint(ByVal long1 As Long) As Integer
         Try
             If long1 > Integer.MaxValue Then
                 ' 3000000000 becomes -1294967296, the same 32 bits.
@@ -260,13 +260,13 @@ Partial Class NetworkBuffer
     '''<param name="int1">コンバート元の値</param>
     '''<returns>コンバート結果の値</returns>
     '''<remarks></remarks>
-    Private Shared Function ByteSize4FromFloat(ByVal int1 As Integer) As Long
+    Private Shared Function Uint4FromInt(ByVal int1 As Integer) As Long
         Try
             If int1 < 0 Then
                 ' Integer plus UInteger widens to Long, so -1 becomes 4294967295 without overflow.
-                Return CLng(int1 + UInteger.MaxValue + 1)
+                Return int1 + UInteger.MaxValue + 1
             End If
-            Return CLng(int1)
+            Return int1
         Catch
         End Try
     End Function

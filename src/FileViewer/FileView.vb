@@ -1,4 +1,4 @@
-Namespace a
+Namespace FileViewer
 ''' <summary>
 ''' フォルダ表示: RootFolder 直下のフォルダとファイル (名前, サイズ, 更新日時)
 ''' </summary>
