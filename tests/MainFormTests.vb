@@ -51,7 +51,7 @@ Public Class MainFormTests
             Assert.Equal(objSaved, objSecond.Bounds)
             Assert.True(objSecond.MenuReserveExecPowerOff.Checked)
             Assert.False(objSecond.MenuReserveExecNone.Checked)
-            Assert.Equal(CByte(1), objSecond.ReserveView.RecordQuality)
+            Assert.Equal(CByte(1), objSecond.ReserveView.PowerMode)
         Finally
             CloseMain(objSecond)
         End Try
@@ -63,7 +63,7 @@ Public Class MainFormTests
         File.WriteAllText(mstrIni, "[Path]" & vbCrLf & "WorkPath=" & strMissing & vbCrLf)
         Dim objForm As MainForm = StartMain()
         Try
-            Assert.Equal(My.Computer.FileSystem.SpecialDirectories.MyMusic & "\MyOnka\Work", objForm.ReserveView.TitleText)
+            Assert.Equal(My.Computer.FileSystem.SpecialDirectories.MyMusic & "\MyOnka\Work", objForm.ReserveView.WorkPath)
             Assert.False(Directory.Exists(strMissing))
         Finally
             CloseMain(objForm)
@@ -74,7 +74,7 @@ Public Class MainFormTests
     Public Sub ClosingWhileRecordingAsksThenEndsWithoutErrorBoxes()
         File.WriteAllText(mstrIni, "[Path]" & vbCrLf & "WorkPath=" & NewFolder() & vbCrLf)
         Dim objList As New ReservationList
-        objList.ReserveUpdate(New TagHelpers.TagRecord With {.Name = "録音中の番組", .Label = Guid.NewGuid().ToString(),
+        objList.ReserveUpdate(New TagHelpers.TagRecord With {.Name = "録音中の番組", .SearchKey = Guid.NewGuid().ToString(),
                               .StartDate = Now.AddMinutes(-1), .EndDate = Now.AddMinutes(10)})
         objList.SaveToFile(Path.Combine(Application.StartupPath, "reserve.csv"))
         Dim objForm As MainForm = StartMain()

@@ -44,7 +44,7 @@ Public Class OptionsTests
                       "出力フォルダ: 出力フォルダの文字列が半角170文字を超えています",
                       "出力フォルダ: 出力フォルダが存在しません"},
                      mlstSeen.Select(Function(s) s.Substring(0, s.IndexOf("フォルダ", s.IndexOf(": ")) + 4) & s.Substring(s.IndexOf("フォルダ", s.IndexOf(": ")) + 4).Split(" "c, ChrW(10), ChrW(13))(0)))
-        Assert.NotEqual(strFolder, mobjMain.ReserveView.TitleText)
+        Assert.NotEqual(strFolder, mobjMain.ReserveView.WorkPath)
     End Sub
 
     <Fact>
@@ -55,9 +55,9 @@ Public Class OptionsTests
 
         Assert.Empty(mlstSeen)
         Assert.True(mobjMain.Enabled, "enabled")
-        Assert.Equal(strWork, mobjMain.ReserveView.TitleText)
-        Assert.Equal(strOut, mobjMain.ReserveView.SourceText)
-        Assert.Equal(1.0F, mobjMain.ReserveView.VolumeLevel)
+        Assert.Equal(strWork, mobjMain.ReserveView.WorkPath)
+        Assert.Equal(strOut, mobjMain.ReserveView.OutPath)
+        Assert.Equal(1.0F, mobjMain.ReserveView.SliceTime)
         mobjMain.Close()
         Application.DoEvents()
         Assert.True(File.Exists(Path.Combine(Application.StartupPath, "onka.ini")), mobjMain.IsDisposed & mobjMain.Visible & String.Join(vbLf, mobjMain.LogView.LogListBox.Items.Cast(Of String)))

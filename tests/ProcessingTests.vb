@@ -22,9 +22,9 @@ Public Class ProcessingTests
 
         Dim lstStatus As New List(Of String)
         Assert.True(RunJob(New TrackTags With {
-            .Keywords = {strWave}, .Comment = "key", .Album = strOut, .Title = "番組",
-            .IsCompilation = True, .Volume = 1.0F, .Quality = 2,
-            .IsMono = True, .IsProtected = True, .Encoding = 2, .IsLocked = True, .IsExplicit = True}, lstStatus))
+            .RecordedFiles = {strWave}, .SearchKey = "key", .OutPath = strOut, .Title = "番組",
+            .SilentSeparate = True, .SliceTime = 1.0F, .SliceVolume = 2,
+            .VolumeAdjust = True, .Mp3Compress = True, .CompressedQuality = 2, .WaveFileDelete = True, .PlaylistCreate = True}, lstStatus))
 
         Assert.Equal("正常終了" & Now.ToString("'('MM月dd日')'"), lstStatus.Last())
         Dim strFolder As String = Path.Combine(strOut, "番組")
@@ -117,8 +117,8 @@ Public Class ProcessingTests
             Dim strWave As String = Path.Combine(strWork, "q" & objCase.Quality & ".wav")
             WriteWave(strWave, 44100, 2, Tone(44100, 1, 8000))
             Dim strOut As String = NewFolder()
-            Assert.True(RunJob(New TrackTags With {.Keywords = {strWave}, .Comment = "key", .Album = strOut, .Title = "t",
-                                                   .IsProtected = True, .Encoding = objCase.Quality}, New List(Of String)))
+            Assert.True(RunJob(New TrackTags With {.RecordedFiles = {strWave}, .SearchKey = "key", .OutPath = strOut, .Title = "t",
+                                                   .Mp3Compress = True, .CompressedQuality = objCase.Quality}, New List(Of String)))
             Assert.All(Mp3Frames(Path.Combine(strOut, "t", "q" & objCase.Quality & ".mp3")), Sub(f) Assert.Equal(objCase.Kbps * 1000, f.BitRate))
             Assert.True(File.Exists(Path.Combine(strOut, "t", "q" & objCase.Quality & ".wav")))
         Next

@@ -19,8 +19,8 @@ Public Class RecordingTests
             AddHandler objRecorder.CompletedRaised, Sub(t) objDone.Add(t)
             AddHandler objRecorder.StatusRaised, Sub(m, k) lstStatus.Add(m)
             AddHandler objRecorder.MessageRaised, Sub(m) lstLog.Add(m)
-            objRecorder.Start(New TrackTags With {.TrackNumber = 2, .Artist = strFolder, .Comment = "key",
-                                                  .RecordedDate = Now.AddSeconds(2.5)})
+            objRecorder.Start(New TrackTags With {.WaveQuality = 2, .WorkPath = strFolder, .SearchKey = "key",
+                                                  .EndTime = Now.AddSeconds(2.5)})
         End Using
         Environment.SetEnvironmentVariable("WAVEIN_SOURCE", Nothing)
 
@@ -28,7 +28,7 @@ Public Class RecordingTests
         Assert.Contains("録音中", lstStatus)
         Assert.Equal("録音終了･変換待ち", lstStatus.Last())
         Assert.Equal({"録音を開始します", "録音が終了しました"}, {lstLog.First(), lstLog.Last()})
-        Dim strRecorded As String = objDone(0).Keywords.Single()
+        Dim strRecorded As String = objDone(0).RecordedFiles.Single()
         Assert.Matches("\d{4}年\d\d月\d\d日\d\d時\d\d分\.wav$", strRecorded)
         Using objReader As New WaveFileReader(strRecorded)
             Assert.Equal(New WaveFormat(44100, 16, 1), objReader.WaveFormat)

@@ -177,9 +177,9 @@ Public Class ReservationTests
         Dim objList As New ReservationList
         AddHandler objList.ErrorRaised, Sub(ex) Assert.Fail(ex.ToString())
         Dim dtMonday As Date = Today.AddDays(((9 - Weekday(Today)) Mod 7) + 7)
-        objList.ReserveUpdate(New TagHelpers.TagRecord With {.Label = "once", .Index = 0,
+        objList.ReserveUpdate(New TagHelpers.TagRecord With {.SearchKey = "once", .DayOfWeek = 0,
                               .StartDate = dtMonday.AddHours(9), .EndDate = dtMonday.AddHours(10)})
-        objList.ReserveUpdate(New TagHelpers.TagRecord With {.Label = "night", .Index = 2,
+        objList.ReserveUpdate(New TagHelpers.TagRecord With {.SearchKey = "night", .DayOfWeek = 2,
                               .StartDate = TimeSerial(23, 0, 0), .EndDate = TimeSerial(1, 0, 0)})
 
         Assert.Equal("once", objList.FindOverlappingTitle(dtMonday.AddHours(9.5), dtMonday.AddHours(11), 0, "new"))
@@ -193,7 +193,7 @@ Public Class ReservationTests
     <Fact>
     Public Sub WeeklyReservationsExpandToTheirDaysForThirteenWeeks()
         Dim objList As New ReservationList
-        objList.ReserveUpdate(New TagHelpers.TagRecord With {.Label = "w", .Index = 2 Or 8,
+        objList.ReserveUpdate(New TagHelpers.TagRecord With {.SearchKey = "w", .DayOfWeek = 2 Or 8,
                               .StartDate = TimeSerial(21, 0, 0), .EndDate = TimeSerial(21, 30, 0)})
         Dim dtNow As Date = Now
         Dim lstSlots = objList.GetScheduledSlots(dtNow).Cast(Of ReservationList.ReservationSlot)().ToList()
@@ -213,9 +213,9 @@ Public Class ReservationTests
     Public Sub ReserveCsvRoundTripKeepsEveryField()
         Dim strFile As String = Path.Combine(NewFolder(), "reserve.csv")
         Dim objRecord As New TagHelpers.TagRecord With {.IsEnabled = True, .Name = New ErrorNotifier().strGetShaped(" a,b:c/d "),
-            .Index = 42, .StartDate = TimeSerial(23, 15, 0), .EndDate = TimeSerial(0, 45, 0), .Level = 4, .IsActive = True,
-            .IsVisible = False, .Offset = 30, .IsArchived = True, .IsDefault = True, .IsShared = False, .Priority = 4,
-            .IsPinned = True, .Label = Guid.NewGuid().ToString(), .Mode = 0, .Flags = 0}
+            .DayOfWeek = 42, .StartDate = TimeSerial(23, 15, 0), .EndDate = TimeSerial(0, 45, 0), .WaveQuality = 4, .SilentSeparate = True,
+            .TimeSeparate = False, .SeparateTime = 30, .VolumeAdjust = True, .Mp3Compress = True, .WmaCompress = False, .CompressedQuality = 4,
+            .WaveFileDelete = True, .SearchKey = Guid.NewGuid().ToString(), .DeviceId = 0, .RemoconChannel = 0}
         Dim objSaved As New ReservationList
         objSaved.ReserveUpdate(objRecord)
         Assert.True(objSaved.SaveToFile(strFile))
@@ -223,7 +223,7 @@ Public Class ReservationTests
         Dim objLoaded As New ReservationList
         Assert.True(objLoaded.LoadFromFile(strFile))
         Assert.Equal(1, objLoaded.Count)
-        Assert.Equal(objRecord, objLoaded.GetItem(objRecord.Label))
+        Assert.Equal(objRecord, objLoaded.GetItem(objRecord.SearchKey))
         Assert.Equal("a_b_c_d", objRecord.Name)
     End Sub
 

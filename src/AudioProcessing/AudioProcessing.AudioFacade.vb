@@ -20,8 +20,8 @@ Namespace AudioProcessing
 #Region "変数"
         Private WithEvents MobjEffect As WaveSplitter
         Private WithEvents MobjEncode As Mp3Encoder.Mp3Converter = Nothing
-        '処理中のファイルに対するピークメーター
-        Private mfltPeak As Single = 0
+        '処理中のファイルの進捗
+        Private mfltProgress As Single = 0
         Private mblnDisposed As Boolean = False
 #End Region
 #Region "メソッド"
@@ -30,15 +30,15 @@ Namespace AudioProcessing
         ''' Returns the splitter's progress while it is busy, otherwise the encoder's while it
         ''' converts, otherwise 0. The splitter is checked first.
         ''' </summary>
-        Public Function GetLevel() As Single
+        Public Function GetProgress() As Single
             ' The value is reset on each call, so a reading left by an earlier call is not
             ' returned when neither component is working.
-            mfltPeak = 0
+            mfltProgress = 0
             Try
                 If MobjEffect.IsBusy = True Then
-                    mfltPeak = MobjEffect.Progress
+                    mfltProgress = MobjEffect.Progress
                 ElseIf MobjEncode.IsConverting Then
-                    mfltPeak = MobjEncode.GetProgress()
+                    mfltProgress = MobjEncode.GetProgress()
                 End If
             Catch ex As Exception
                 ' Catch and Throw rethrow the exception unchanged, so callers receive the
@@ -46,7 +46,7 @@ Namespace AudioProcessing
                 Throw
             End Try
 
-            Return mfltPeak
+            Return mfltProgress
         End Function
 
         ''' <summary>
@@ -72,31 +72,31 @@ Namespace AudioProcessing
         ''' This method and the three below forward their arguments unchanged to one component and
         ''' add no checks of their own.
         ''' </summary>
-        Public Function GetEntries(ByVal strFileName As String, ByVal shtBitrate As Short) As ArrayList
+        Public Function SplitBySeconds(ByVal strFileName As String, ByVal shtSeconds As Short) As ArrayList
             Try
-                Return MobjEffect.SplitBySeconds(strFileName, shtBitrate)
+                Return MobjEffect.SplitBySeconds(strFileName, shtSeconds)
             Catch ex As Exception
                 Throw
             End Try
         End Function
 
-        Public Function QueryWithFilter(ByVal strFileName As String, ByVal sngHz As Single, ByVal sngVibrato As Byte) As ArrayList
+        Public Function SplitOnSilence(ByVal strFileName As String, ByVal sngSliceTime As Single, ByVal bytSliceVolume As Byte) As ArrayList
             Try
-                Return MobjEffect.SplitOnSilence(strFileName, sngHz, sngVibrato)
+                Return MobjEffect.SplitOnSilence(strFileName, sngSliceTime, bytSliceVolume)
             Catch ex As Exception
                 Throw
             End Try
         End Function
 
-        Public Sub SetMetadata(ByVal strPath As String, ByVal strList As String)
+        Public Sub NormalizeFile(ByVal strSrc As String, ByVal strDst As String)
             Try
-                MobjEffect.NormalizeFile(strPath, strList)
+                MobjEffect.NormalizeFile(strSrc, strDst)
             Catch ex As Exception
                 Throw
             End Try
         End Sub
 
-        Public Sub SetEncodedValue(ByVal strSrc As String, ByVal strDst As String, ByVal intBitrate As Integer)
+        Public Sub EncodeMp3(ByVal strSrc As String, ByVal strDst As String, ByVal intBitrate As Integer)
             Try
                 MobjEncode.Encode(strSrc, strDst, intBitrate)
             Catch ex As Exception

@@ -12,25 +12,25 @@ Namespace AudioRecording
         ''' do not survive.
         ''' </summary>
         Friend Declare Function WritePrivateProfileString Lib "kernel32.dll" _
-                Alias "WritePrivateProfileStringA" (ByVal p0 As String, _
-                        ByVal p1 As String, ByVal p2 As String, _
-                        ByVal p3 As String) As Integer
+                Alias "WritePrivateProfileStringA" (ByVal lpAppName As String, _
+                        ByVal lpKeyName As String, ByVal lpString As String, _
+                        ByVal lpFileName As String) As Integer
         ''' <summary>
         ''' p3 receives the value and must already hold at least p4 characters. The return value is
         ''' the count copied.
         ''' </summary>
         Friend Declare Function GetPrivateProfileString Lib "kernel32.dll" _
-                Alias "GetPrivateProfileStringA" (ByVal p0 As String, _
-                        ByVal p1 As String, ByVal p2 As String, ByVal p3 As String, _
-                        ByVal p4 As Integer, ByVal p5 As String) As Integer
+                Alias "GetPrivateProfileStringA" (ByVal lpAppName As String, _
+                        ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, _
+                        ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
 
         ''' <summary>
         ''' p1 must be a preallocated buffer of p2 characters.
         ''' </summary>
         Friend Declare Function GetShortPathName Lib "kernel32" _
-                Alias "GetShortPathNameA" (ByVal p0 As String, _
-                        ByVal p1 As String, ByVal p2 As Integer) As Integer
+                Alias "GetShortPathNameA" (ByVal lpszLongPath As String, _
+                        ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
 
         Private Sub New()
 

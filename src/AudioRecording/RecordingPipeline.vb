@@ -9,7 +9,7 @@ Namespace AudioRecording
 
         ''' --- Private ---------------------------------------------------------------------------------
 
-        Private mobjDictionary As TrackTags = Nothing
+        Private mobjTags As TrackTags = Nothing
         Private ReadOnly mstrSessionId As String
         Private mobjRestartStack As Stack(Of TrackTags) = Nothing
         Private mobjConvertStack As Stack(Of TrackTags) = Nothing
@@ -32,194 +32,194 @@ Namespace AudioRecording
 
         ''' --- Property --------------------------------------------------------------------------------
 
-        Public Property Active() As Boolean
+        Public Property PlaylistCreate() As Boolean
             Get
-                ' Each property below forwards to a field of the current tag set under a different
-                ' name. mobjDictionary is Nothing after Init, so these need it assigned first.
-                Return mobjDictionary.IsExplicit
+                ' Each property below forwards to a field of the current tag set, most under the
+                ' same name. mobjTags is Nothing after Init, so these need it assigned first.
+                Return mobjTags.PlaylistCreate
             End Get
             Set(value As Boolean)
-                mobjDictionary.IsExplicit = value
+                mobjTags.PlaylistCreate = value
             End Set
         End Property
 
         Public Property Visible() As Boolean
             Get
-                Return mobjDictionary.IsInstrumental
+                Return mobjTags.IsInstrumental
             End Get
             Set(value As Boolean)
-                mobjDictionary.IsInstrumental = value
+                mobjTags.IsInstrumental = value
             End Set
         End Property
 
         Public Property Title() As String
             Get
-                Return mobjDictionary.Title
+                Return mobjTags.Title
             End Get
             Set(value As String)
-                mobjDictionary.Title = value
+                mobjTags.Title = value
             End Set
         End Property
 
         Public Property StartTime() As DateTime
             Get
-                Return mobjDictionary.ReleaseDate
+                Return mobjTags.StartTime
             End Get
             Set(value As DateTime)
-                mobjDictionary.ReleaseDate = value
+                mobjTags.StartTime = value
             End Set
         End Property
 
         Public Property EndTime() As DateTime
             Get
-                Return mobjDictionary.RecordedDate
+                Return mobjTags.EndTime
             End Get
             Set(value As DateTime)
-                mobjDictionary.RecordedDate = value
+                mobjTags.EndTime = value
             End Set
         End Property
 
-        Public Property Level() As Byte
+        Public Property WaveQuality() As Byte
             Get
-                Return mobjDictionary.TrackNumber
+                Return mobjTags.WaveQuality
             End Get
             Set(value As Byte)
-                mobjDictionary.TrackNumber = value
+                mobjTags.WaveQuality = value
             End Set
         End Property
 
-        Public Property Priority() As Byte
+        Public Property DeviceId() As Byte
             Get
-                Return mobjDictionary.DiscNumber
+                Return mobjTags.DeviceId
             End Get
             Set(value As Byte)
-                mobjDictionary.DiscNumber = value
+                mobjTags.DeviceId = value
             End Set
         End Property
 
-        Public Property Locked() As Boolean
+        Public Property SilentSeparate() As Boolean
             Get
-                Return mobjDictionary.IsCompilation
+                Return mobjTags.SilentSeparate
             End Get
             Set(value As Boolean)
-                mobjDictionary.IsCompilation = value
+                mobjTags.SilentSeparate = value
             End Set
         End Property
 
-        Public Property Scale() As Single
+        Public Property SliceTime() As Single
             Get
-                Return mobjDictionary.Volume
+                Return mobjTags.SliceTime
             End Get
             Set(value As Single)
-                mobjDictionary.Volume = value
+                mobjTags.SliceTime = value
             End Set
         End Property
 
-        Public Property Channel() As Byte
+        Public Property SliceVolume() As Byte
             Get
-                Return mobjDictionary.Quality
+                Return mobjTags.SliceVolume
             End Get
             Set(value As Byte)
-                mobjDictionary.Quality = value
+                mobjTags.SliceVolume = value
             End Set
         End Property
 
-        Public Property Muted() As Boolean
+        Public Property TimeSeparate() As Boolean
             Get
-                Return mobjDictionary.IsFavorite
+                Return mobjTags.TimeSeparate
             End Get
             Set(value As Boolean)
-                mobjDictionary.IsFavorite = value
+                mobjTags.TimeSeparate = value
             End Set
         End Property
 
-        Public Property Offset() As Short
+        Public Property SeparateTime() As Short
             Get
-                Return mobjDictionary.Duration
+                Return mobjTags.SeparateTime
             End Get
             Set(value As Short)
-                mobjDictionary.Duration = value
+                mobjTags.SeparateTime = value
             End Set
         End Property
 
-        Public Property Hidden() As Boolean
+        Public Property VolumeAdjust() As Boolean
             Get
-                Return mobjDictionary.IsMono
+                Return mobjTags.VolumeAdjust
             End Get
             Set(value As Boolean)
-                mobjDictionary.IsMono = value
+                mobjTags.VolumeAdjust = value
             End Set
         End Property
 
-        Public Property Repeat() As Boolean
+        Public Property Mp3Compress() As Boolean
             Get
-                Return mobjDictionary.IsProtected
+                Return mobjTags.Mp3Compress
             End Get
             Set(value As Boolean)
-                mobjDictionary.IsProtected = value
+                mobjTags.Mp3Compress = value
             End Set
         End Property
 
-        Public Property Selected() As Boolean
+        Public Property WmaCompress() As Boolean
             Get
-                Return mobjDictionary.IsHidden
+                Return mobjTags.WmaCompress
             End Get
             Set(value As Boolean)
-                mobjDictionary.IsHidden = value
+                mobjTags.WmaCompress = value
             End Set
         End Property
 
-        Public Property Mode() As Byte
+        Public Property CompressedQuality() As Byte
             Get
-                Return mobjDictionary.Encoding
+                Return mobjTags.CompressedQuality
             End Get
             Set(value As Byte)
-                mobjDictionary.Encoding = value
+                mobjTags.CompressedQuality = value
             End Set
         End Property
 
-        Public Property Enabled() As Boolean
+        Public Property WaveFileDelete() As Boolean
             Get
-                Return mobjDictionary.IsLocked
+                Return mobjTags.WaveFileDelete
             End Get
             Set(value As Boolean)
-                mobjDictionary.IsLocked = value
+                mobjTags.WaveFileDelete = value
             End Set
         End Property
 
-        Public Property Label() As String
+        Public Property WorkPath() As String
             Get
-                Return mobjDictionary.Artist
+                Return mobjTags.WorkPath
             End Get
             Set(value As String)
-                mobjDictionary.Artist = value
+                mobjTags.WorkPath = value
             End Set
         End Property
 
-        Public Property Path() As String
+        Public Property OutPath() As String
             Get
-                Return mobjDictionary.Album
+                Return mobjTags.OutPath
             End Get
             Set(value As String)
-                mobjDictionary.Album = value
+                mobjTags.OutPath = value
             End Set
         End Property
 
-        Public Property Description() As String
+        Public Property SearchKey() As String
             Get
-                Return mobjDictionary.Comment
+                Return mobjTags.SearchKey
             End Get
             Set(value As String)
-                mobjDictionary.Comment = value
+                mobjTags.SearchKey = value
             End Set
         End Property
 
         Public Property Status() As Byte
             Get
-                Return mobjDictionary.Category
+                Return mobjTags.Category
             End Get
             Set(value As Byte)
-                mobjDictionary.Category = value
+                mobjTags.Category = value
             End Set
         End Property
 
@@ -243,7 +243,7 @@ Namespace AudioRecording
                 ' The record loop picks this up within about 500 ms once the recorder is idle. The
                 ' lock keeps this push apart from the loop's pop on its pool thread.
                 SyncLock mobjRestartStack
-                    mobjRestartStack.Push(mobjDictionary)
+                    mobjRestartStack.Push(mobjTags)
                 End SyncLock
 
             Catch ex As System.Exception
@@ -264,7 +264,7 @@ Namespace AudioRecording
                     RaiseEvent ProcessingFinished()
                 End If
 
-                If MobjCnvThread.IsRecording(strKey) Then
+                If MobjCnvThread.IsConverting(strKey) Then
                     MobjCnvThread.Stop()
                     RaiseEvent ProcessingFinished()
                 End If
@@ -286,7 +286,7 @@ Namespace AudioRecording
                     MobjRecThread.Cancel()
                 End If
 
-                If MobjCnvThread.IsRecording() Then
+                If MobjCnvThread.IsConverting() Then
                     MobjCnvThread.Stop()
                 End If
 
@@ -305,7 +305,7 @@ Namespace AudioRecording
             Try
 
                 bolResult = MobjRecThread.IsRecording(strKey) Or
-                        MobjCnvThread.IsRecording(strKey)
+                        MobjCnvThread.IsConverting(strKey)
 
             Catch ex As System.Exception
                 '   ログ
@@ -320,7 +320,7 @@ Namespace AudioRecording
             Try
 
                 bolResult = MobjRecThread.IsRecording() Or
-                        MobjCnvThread.IsRecording()
+                        MobjCnvThread.IsConverting()
 
             Catch ex As System.Exception
                 '   ログ
@@ -448,7 +448,7 @@ Namespace AudioRecording
 
                 mobjRestartStack = New Stack(Of TrackTags)()
                 mobjConvertStack = New Stack(Of TrackTags)()
-                mobjDictionary = Nothing
+                mobjTags = Nothing
                 MobjRecThread = New WaveRecorder()
                 MobjCnvThread = New RecordingPipeline2()
                 mbolRecLoop = True
@@ -545,7 +545,7 @@ Namespace AudioRecording
 
         Private Sub ConvertLoop()
             Do
-                If MobjCnvThread.IsRecording() Or mobjConvertStack.Count = 0 Then
+                If MobjCnvThread.IsConverting() Or mobjConvertStack.Count = 0 Then
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
                 Else

@@ -107,7 +107,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
     Private m_blnDisposed As Boolean
 
     '■メソッド
-    Friend Function IsRecording() As Boolean
+    Friend Function IsConverting() As Boolean
         Dim blnResult As Boolean = False
         Try
             If (Me.m_bytStatus And c_bytStatusRunning) <> 0 Then
@@ -119,12 +119,12 @@ Friend Class RecordingPipeline2 : Implements IDisposable
         End Try
         Return blnResult
     End Function
-    Friend Function IsRecording(ByVal strKey As String) As Boolean
+    Friend Function IsConverting(ByVal strKey As String) As Boolean
         Dim blnResult As Boolean = False
         Try
-            ' Matches only the job whose Comment equals strKey. m_typTags is Nothing until RunJob
+            ' Matches only the job whose SearchKey equals strKey. m_typTags is Nothing until RunJob
             ' has been called.
-            If strKey = m_typTags.Comment Then
+            If strKey = m_typTags.SearchKey Then
                 If (Me.m_bytStatus And c_bytStatusRunning) <> 0 Then
                     blnResult = True
                 End If
@@ -161,7 +161,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
             m_objTimer = New System.Threading.Timer(
               objCallback, Nothing, 0, 500)
 
-            Me.P録音処理()
+            Me.P変換処理()
 
             ' New ticks stop, and a tick already running ends, before the final status is raised,
             ' so a later tick cannot replace it with a stage message.
@@ -179,14 +179,14 @@ Friend Class RecordingPipeline2 : Implements IDisposable
                 RaiseEvent ProgressReceived(
                   c_str正常終了 &
                   Now.ToString("'('MM月dd日')'"),
-                  m_typTags.Comment)
+                  m_typTags.SearchKey)
                 RaiseEvent MessageReceived(c_str予約終了)
             End If
 
             If (Me.m_bytStatus And c_bytStatusCancel) <> 0 Then
                 RaiseEvent ProgressReceived(
                   c_strキャンセル,
-                  m_typTags.Comment)
+                  m_typTags.SearchKey)
                 RaiseEvent MessageReceived(c_strキャンセルしました)
             End If
 
@@ -202,31 +202,31 @@ Friend Class RecordingPipeline2 : Implements IDisposable
     ''' exist before the move, and the playlist is written last from the moved paths. Each stage
     ''' returns the file list that the next stage takes over.
     ''' </summary>
-    Private Sub P録音処理()
+    Private Sub P変換処理()
         Try
-            ' Copies Keywords into a new list, so the stages never change the caller's list.
+            ' Copies RecordedFiles into a new list, so the stages never change the caller's list.
             Dim lstFiles As New Collections.Generic.List(Of String)(
-              m_typTags.Keywords)
+              m_typTags.RecordedFiles)
 
             ' The inner parentheses are needed. <> binds tighter than And, so this reads as
-            ' ((status And Running) <> 0) And IsFavorite. A stage that failed has already cleared
+            ' ((status And Running) <> 0) And TimeSeparate. A stage that failed has already cleared
             ' Running through P例外発生, so every later stage is skipped.
-            If (Me.m_bytStatus And c_bytStatusRunning) <> 0 And m_typTags.IsFavorite Then
+            If (Me.m_bytStatus And c_bytStatusRunning) <> 0 And m_typTags.TimeSeparate Then
                 lstFiles =
                   Me.F時間指定分割(lstFiles, m_typTags)
             End If
 
-            If (Me.m_bytStatus And c_bytStatusRunning) <> 0 And m_typTags.IsCompilation Then
+            If (Me.m_bytStatus And c_bytStatusRunning) <> 0 And m_typTags.SilentSeparate Then
                 lstFiles =
                   Me.F無音検出分割(lstFiles, m_typTags)
             End If
 
-            If (Me.m_bytStatus And c_bytStatusRunning) <> 0 And m_typTags.IsMono Then
+            If (Me.m_bytStatus And c_bytStatusRunning) <> 0 And m_typTags.VolumeAdjust Then
                 lstFiles =
                   Me.F音量自動調節(lstFiles)
             End If
 
-            If (Me.m_bytStatus And c_bytStatusRunning) <> 0 And m_typTags.IsProtected Then
+            If (Me.m_bytStatus And c_bytStatusRunning) <> 0 And m_typTags.Mp3Compress Then
                 lstFiles = Me.FMP3変換(lstFiles, m_typTags)
             End If
 
@@ -245,7 +245,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
                   lstFiles, m_typTags)
             End If
 
-            If (Me.m_bytStatus And c_bytStatusRunning) <> 0 And m_typTags.IsExplicit Then
+            If (Me.m_bytStatus And c_bytStatusRunning) <> 0 And m_typTags.PlaylistCreate Then
                 lstFiles = Me.Fプレイリスト作成(
                   lstFiles, m_typTags)
             End If
@@ -256,7 +256,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
     End Sub
 
     ''' <summary>
-    ''' Splits every file into pieces of typTags.Duration minutes. The length goes to GetEntries in
+    ''' Splits every file into pieces of typTags.SeparateTime minutes. The length goes to SplitBySeconds in
     ''' seconds as a Short, so anything above 546 minutes overflows (547 * 60 = 32820 &gt; 32767).
     ''' The overflow is caught below as a stage error and ends the pipeline.
     ''' </summary>
@@ -267,7 +267,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
             Dim intCount As Integer = 0
             RaiseEvent MessageReceived(c_str時間指定分割開始)
             RaiseEvent MessageReceived(
-              typTags.Duration &
+              typTags.SeparateTime &
               c_str分ごとに分割します)
 
             m_bytStage = PipelineStage.TimeSplit
@@ -289,9 +289,9 @@ Friend Class RecordingPipeline2 : Implements IDisposable
 
                 'WAVEの分割を行う
                 Dim lstSplit As Collections.ArrayList =
-                  MobjWaveEffect.GetEntries(
+                  MobjWaveEffect.SplitBySeconds(
                   strWaveFile,
-                  CShort(typTags.Duration * 60))
+                  CShort(typTags.SeparateTime * 60))
 
                 '分割が必要なかったら続行
                 If lstSplit.Count > 1 Then
@@ -333,8 +333,8 @@ Friend Class RecordingPipeline2 : Implements IDisposable
 
                 'WAVEの分割を行う
                 Dim lstSplit As Collections.ArrayList =
-                  MobjWaveEffect.QueryWithFilter(strWaveFile,
-                                         typTags.Volume, typTags.Quality)
+                  MobjWaveEffect.SplitOnSilence(strWaveFile,
+                                         typTags.SliceTime, typTags.SliceVolume)
 
                 '分割が必要なかったら続行
                 If lstSplit.Count > 1 Then
@@ -382,7 +382,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
                 intCount += 1
                 Me.m_strCount =
                   " [" & intCount.ToString & "/" & lstFiles.Count & "] "
-                MobjWaveEffect.SetMetadata(strInFile, strOutFile)
+                MobjWaveEffect.NormalizeFile(strInFile, strOutFile)
                 My.Computer.FileSystem.DeleteFile(strInFile)
 
                 lstResult.Add(strOutFile)
@@ -413,7 +413,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
             m_strStageName = c_strMP3変換
 
             'ビットレートの設定をする
-            Select Case typTags.Encoding
+            Select Case typTags.CompressedQuality
                 Case c_bytMP3Mode0
                     intBitrate = c_intBitrateLow
                 Case c_bytMP3Mode1
@@ -449,11 +449,11 @@ Friend Class RecordingPipeline2 : Implements IDisposable
                 intCount += 1
                 Me.m_strCount =
                   " [" & intCount.ToString & "/" & lstFiles.Count & "] "
-                MobjWaveEffect.SetEncodedValue(strWaveFile, strMp3File, intBitrate)
+                MobjWaveEffect.EncodeMp3(strWaveFile, strMp3File, intBitrate)
 
-                ' Unless IsLocked is set, both the WAVE and the MP3 stay in the list and are moved
+                ' Unless WaveFileDelete is set, both the WAVE and the MP3 stay in the list and are moved
                 ' and listed in the playlist together.
-                If m_typTags.IsLocked Then
+                If m_typTags.WaveFileDelete Then
                     My.Computer.FileSystem.DeleteFile(strWaveFile)
                 Else
                     lstResult.Add(strWaveFile)
@@ -504,9 +504,9 @@ Friend Class RecordingPipeline2 : Implements IDisposable
 
             Dim strOutDir As String
             RaiseEvent MessageReceived(c_str出力フォルダ作成開始)
-            ' The output folder is Album\Title. Fファイル移動 and Fプレイリスト作成 build the same path and must
+            ' The output folder is OutPath\Title. Fファイル移動 and Fプレイリスト作成 build the same path and must
             ' stay in step with this one.
-            strOutDir = IO.Path.Combine(typTags.Album,
+            strOutDir = IO.Path.Combine(typTags.OutPath,
                                       typTags.Title)
 
             RaiseEvent MessageReceived(strOutDir)
@@ -539,7 +539,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
             m_bytStage = PipelineStage.FileMove
             m_strStageName = c_strファイル移動
 
-            strOutDir = IO.Path.Combine(typTags.Album,
+            strOutDir = IO.Path.Combine(typTags.OutPath,
                                         typTags.Title)
 
             For Each strSourceFile As String In lstFiles
@@ -629,7 +629,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
                 ' relative to the playlist inside the output folder.
                 sbPlaylist.Append(IO.Path.GetFileName(strFile) & vbCrLf)
             Next
-            Dim strOutDir As String = IO.Path.Combine(typTags.Album,
+            Dim strOutDir As String = IO.Path.Combine(typTags.OutPath,
                                                   typTags.Title)
             ' The playlist is named after the first file, for example a.mp3 gives a.m3u. An empty
             ' list throws here and is reported as a stage error. An existing playlist is
@@ -682,16 +682,16 @@ Friend Class RecordingPipeline2 : Implements IDisposable
             Select Case m_bytStage
                 Case PipelineStage.SilenceSplit
                     strMessage = m_strStageName & m_strCount &
-                                  MobjWaveEffect.GetLevel().ToString("000'%'")
+                                  MobjWaveEffect.GetProgress().ToString("000'%'")
                 Case PipelineStage.TimeSplit
                     strMessage = m_strStageName & m_strCount &
-                                  MobjWaveEffect.GetLevel().ToString("000'%'")
+                                  MobjWaveEffect.GetProgress().ToString("000'%'")
                 Case PipelineStage.VolumeAdjust
                     strMessage = m_strStageName & m_strCount &
-                                  MobjWaveEffect.GetLevel().ToString("000'%'")
+                                  MobjWaveEffect.GetProgress().ToString("000'%'")
                 Case PipelineStage.Mp3Convert
                     strMessage = m_strStageName & m_strCount &
-                                  MobjWaveEffect.GetLevel().ToString("000'%'")
+                                  MobjWaveEffect.GetProgress().ToString("000'%'")
                 Case PipelineStage.FileMove
                     strMessage = m_strStageName & m_strCount
                 Case Else
@@ -699,7 +699,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
             End Select
             RaiseEvent ProgressReceived(
               strMessage,
-              m_typTags.Comment)
+              m_typTags.SearchKey)
         Catch
 
         End Try
@@ -715,7 +715,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
             End If
             RaiseEvent ProgressReceived(
               c_strエラー,
-              m_typTags.Comment)
+              m_typTags.SearchKey)
             RaiseEvent MessageReceived(
               ex.Message & vbCrLf & ex.StackTrace)
             m_bytStatus = c_bytStatusIdle Or
@@ -793,7 +793,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
     End Enum
     Public Delegate Sub MessageHandler(ByVal strMessage As String)
     ''' <summary>
-    ''' strKey is the job's Comment. Listeners use it to tell jobs apart, and IsRecording(strKey)
+    ''' strKey is the job's SearchKey. Listeners use it to tell jobs apart, and IsConverting(strKey)
     ''' matches against it.
     ''' </summary>
     Public Delegate Sub ProgressHandler(

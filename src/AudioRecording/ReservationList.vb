@@ -98,13 +98,13 @@ Namespace AudioRecording
         End Function
 
         ''' <summary>
-        ''' Stores the record under its Label key, replacing one already stored under that key.
+        ''' Stores the record under its SearchKey, replacing one already stored under that key.
         ''' </summary>
         Public Sub ReserveUpdate(ByVal record As TagHelpers.TagRecord)
-            If mSimpleField.Contains(record.Label) Then
-                mSimpleField.Remove(record.Label)
+            If mSimpleField.Contains(record.SearchKey) Then
+                mSimpleField.Remove(record.SearchKey)
             End If
-            mSimpleField.Add(record, record.Label)
+            mSimpleField.Add(record, record.SearchKey)
         End Sub
 
         Public Function GetItem(ByVal keyString As String) As TagHelpers.TagRecord
@@ -297,7 +297,7 @@ Namespace AudioRecording
                 For Each depItem In mSimpleField
                     depData = CType(depItem, TagHelpers.TagRecord)
 
-                    Dim objData As ArrayList = ART_JoyFieldTime(depData.StartDate, depData.EndDate, depData.Index, depData.Label, startTime)
+                    Dim objData As ArrayList = ART_JoyFieldTime(depData.StartDate, depData.EndDate, depData.DayOfWeek, depData.SearchKey, startTime)
                     For Each item In objData
                         Dim entData As ReservationSlot = CType(item, ReservationSlot)
 
@@ -421,21 +421,21 @@ Namespace AudioRecording
                     ' saved it. A value that fails to convert stops the load at that row.
                     itemData.IsEnabled = CType(text(0), Boolean)
                     itemData.Name = CType(text(1), String)
-                    itemData.Index = CType(text(2), Integer)
+                    itemData.DayOfWeek = CType(text(2), Integer)
                     itemData.StartDate = CType(text(3), DateTime)
                     itemData.EndDate = CType(text(4), DateTime)
-                    itemData.Level = CType(text(5), Byte)
-                    itemData.IsActive = CType(text(6), Boolean)
-                    itemData.IsVisible = CType(text(7), Boolean)
-                    itemData.Offset = CType(text(8), Short)
-                    itemData.IsArchived = CType(text(9), Boolean)
-                    itemData.IsDefault = CType(text(10), Boolean)
-                    itemData.IsShared = CType(text(11), Boolean)
-                    itemData.Priority = CType(text(12), Byte)
-                    itemData.IsPinned = CType(text(13), Boolean)
-                    itemData.Label = CType(text(14), String)
-                    itemData.Mode = CType(text(15), Byte)
-                    itemData.Flags = CType(text(16), Byte)
+                    itemData.WaveQuality = CType(text(5), Byte)
+                    itemData.SilentSeparate = CType(text(6), Boolean)
+                    itemData.TimeSeparate = CType(text(7), Boolean)
+                    itemData.SeparateTime = CType(text(8), Short)
+                    itemData.VolumeAdjust = CType(text(9), Boolean)
+                    itemData.Mp3Compress = CType(text(10), Boolean)
+                    itemData.WmaCompress = CType(text(11), Boolean)
+                    itemData.CompressedQuality = CType(text(12), Byte)
+                    itemData.WaveFileDelete = CType(text(13), Boolean)
+                    itemData.SearchKey = CType(text(14), String)
+                    itemData.DeviceId = CType(text(15), Byte)
+                    itemData.RemoconChannel = CType(text(16), Byte)
 
                     '設定取得
                     ReserveUpdate(itemData)
@@ -462,35 +462,35 @@ Namespace AudioRecording
                 sb.Append(",")
                 sb.Append(record.Name)
                 sb.Append(",")
-                sb.Append(record.Index)
+                sb.Append(record.DayOfWeek)
                 sb.Append(",")
                 sb.Append(record.StartDate)
                 sb.Append(",")
                 sb.Append(record.EndDate)
                 sb.Append(",")
-                sb.Append(record.Level)
+                sb.Append(record.WaveQuality)
                 sb.Append(",")
-                sb.Append(record.IsActive)
+                sb.Append(record.SilentSeparate)
                 sb.Append(",")
-                sb.Append(record.IsVisible)
+                sb.Append(record.TimeSeparate)
                 sb.Append(",")
-                sb.Append(record.Offset)
+                sb.Append(record.SeparateTime)
                 sb.Append(",")
-                sb.Append(record.IsArchived)
+                sb.Append(record.VolumeAdjust)
                 sb.Append(",")
-                sb.Append(record.IsDefault)
+                sb.Append(record.Mp3Compress)
                 sb.Append(",")
-                sb.Append(record.IsShared)
+                sb.Append(record.WmaCompress)
                 sb.Append(",")
-                sb.Append(record.Priority)
+                sb.Append(record.CompressedQuality)
                 sb.Append(",")
-                sb.Append(record.IsPinned)
+                sb.Append(record.WaveFileDelete)
                 sb.Append(",")
-                sb.Append(record.Label)
+                sb.Append(record.SearchKey)
                 sb.Append(",")
-                sb.Append(record.Mode)
+                sb.Append(record.DeviceId)
                 sb.Append(",")
-                sb.Append(record.Flags)
+                sb.Append(record.RemoconChannel)
 
                 ret = sb.ToString
 

@@ -138,8 +138,8 @@ Friend Class ReserveEditForm
             blnSwitchingPageGeneral()
 
             m_bytFlgDispMode = C_FLG_MODE_INSERT
-            ' Every new reservation gets a fresh GUID as its Label.
-            m_objReserve.Label = System.Guid.NewGuid.ToString
+            ' Every new reservation gets a fresh GUID as its SearchKey.
+            m_objReserve.SearchKey = System.Guid.NewGuid.ToString
 
             Me.Text = C_MSG_INSERT
 
@@ -215,13 +215,13 @@ Friend Class ReserveEditForm
             m_bytFlgDispMode = C_FLG_MODE_UPDATE
 
             ' The changed reservation keeps its key, so it replaces the stored one.
-            m_objReserve.Label = objReserve.Label
+            m_objReserve.SearchKey = objReserve.SearchKey
 
             Me.Text = C_MSG_UPDATE
 
             Me.TitleBox.Text = objReserve.Name
 
-            If objReserve.Index = 0 Then
+            If objReserve.DayOfWeek = 0 Then
                 OneDayOption.Checked = True
                 FixedOption.Checked = False
 
@@ -257,26 +257,26 @@ Friend Class ReserveEditForm
                 DatePicker.MinDate = Format(Today(), "general date")
                 DatePicker.Value = DatePicker.MinDate
 
-                ' Nonzero And results convert to True, so each box mirrors one bit of Index.
-                If objReserve.Index And C_FLG_SUNDAY Then
+                ' Nonzero And results convert to True, so each box mirrors one bit of DayOfWeek.
+                If objReserve.DayOfWeek And C_FLG_SUNDAY Then
                     SundayCheck.Checked = True
                 End If
-                If objReserve.Index And C_FLG_MONDAY Then
+                If objReserve.DayOfWeek And C_FLG_MONDAY Then
                     MondayCheck.Checked = True
                 End If
-                If objReserve.Index And C_FLG_TUESDAY Then
+                If objReserve.DayOfWeek And C_FLG_TUESDAY Then
                     TuesdayCheck.Checked = True
                 End If
-                If objReserve.Index And C_FLG_WEDNESDAY Then
+                If objReserve.DayOfWeek And C_FLG_WEDNESDAY Then
                     WednesdayCheck.Checked = True
                 End If
-                If objReserve.Index And C_FLG_THURSDAY Then
+                If objReserve.DayOfWeek And C_FLG_THURSDAY Then
                     ThursdayCheck.Checked = True
                 End If
-                If objReserve.Index And C_FLG_FRIDAY Then
+                If objReserve.DayOfWeek And C_FLG_FRIDAY Then
                     FridayCheck.Checked = True
                 End If
-                If objReserve.Index And C_FLG_SATURDAY Then
+                If objReserve.DayOfWeek And C_FLG_SATURDAY Then
                     SaturdayCheck.Checked = True
                 End If
 
@@ -289,29 +289,29 @@ Friend Class ReserveEditForm
             EndHourNum.Value = CInt(Format(objReserve.EndDate, "HH"))
             EndMinuteNum.Value = CInt(Format(objReserve.EndDate, "mm"))
 
-            ' Level must be 0–5. Any other value throws, which is reported through ErrorOccurred,
+            ' WaveQuality must be 0–5. Any other value throws, which is reported through ErrorOccurred,
             ' and the method returns False.
-            WaveQualityBox.SelectedIndex = objReserve.Level
+            WaveQualityBox.SelectedIndex = objReserve.WaveQuality
 
             ' If both flags are False, the No-division option checked at the top stays selected.
             ' If both are True, the radio buttons share a group, so the later assignment, time
             ' division, wins.
-            MuteDivisionOption.Checked = objReserve.IsActive
-            TimeDivisionOption.Checked = objReserve.IsVisible
-            ' Offset must lie within 1–120, the up-down range, or the assignment throws.
-            DivisionTimeNum.Value = objReserve.Offset
+            MuteDivisionOption.Checked = objReserve.SilentSeparate
+            TimeDivisionOption.Checked = objReserve.TimeSeparate
+            ' SeparateTime must lie within 1–120, the up-down range, or the assignment throws.
+            DivisionTimeNum.Value = objReserve.SeparateTime
 
-            If objReserve.IsArchived = True Then
+            If objReserve.VolumeAdjust = True Then
                 VolumeCheck.CheckState = CheckState.Checked
             Else
                 VolumeCheck.CheckState = CheckState.Unchecked
             End If
 
-            ' This is the reverse of the mapping in blnEdit. IsDefault without IsPinned means MP3
-            ' with the WAVE kept, and with IsPinned it means the WAVE is deleted.
-            If objReserve.IsDefault = True And objReserve.IsPinned = False Then
+            ' This is the reverse of the mapping in blnEdit. Mp3Compress without WaveFileDelete means MP3
+            ' with the WAVE kept, and with WaveFileDelete it means the WAVE is deleted.
+            If objReserve.Mp3Compress = True And objReserve.WaveFileDelete = False Then
                 CompressBox.SelectedIndex = 1
-            ElseIf objReserve.IsDefault = True And objReserve.IsPinned = True Then
+            ElseIf objReserve.Mp3Compress = True And objReserve.WaveFileDelete = True Then
                 CompressBox.SelectedIndex = 2
             Else
                 CompressBox.SelectedIndex = 0
@@ -424,7 +424,7 @@ Friend Class ReserveEditForm
 
                 If OneDayOption.Checked = True Then '1回のみ
 
-                    .Index = 0
+                    .DayOfWeek = 0
                     ' Date and time are joined with a space and parsed as a whole. An end earlier
                     ' than the start means the recording runs past midnight, so the end moves to the
                     ' next day. Example: on one date, 23:30 to 1:00 ends at 1:00 the following day, a
@@ -437,35 +437,35 @@ Friend Class ReserveEditForm
 
                 Else
 
-                    ' Index is a bit set of weekdays: Sunday 1, Monday 2 up to Saturday 64.
-                    ' Example: Monday, Wednesday and Friday give 2 + 8 + 32 = 42. Index 0 is how a
+                    ' DayOfWeek is a bit set of weekdays: Sunday 1, Monday 2 up to Saturday 64.
+                    ' Example: Monday, Wednesday and Friday give 2 + 8 + 32 = 42. DayOfWeek 0 is how a
                     ' one-off reservation is told apart, so a weekly one must have at least one
                     ' day, which the check above enforces.
-                    .Index = 0
+                    .DayOfWeek = 0
                     If SundayCheck.Checked = True Then
-                        .Index = .Index Or C_FLG_SUNDAY
+                        .DayOfWeek = .DayOfWeek Or C_FLG_SUNDAY
                     End If
                     If MondayCheck.Checked = True Then
-                        .Index = .Index Or C_FLG_MONDAY
+                        .DayOfWeek = .DayOfWeek Or C_FLG_MONDAY
                     End If
                     If TuesdayCheck.Checked = True Then
-                        .Index = .Index Or C_FLG_TUESDAY
+                        .DayOfWeek = .DayOfWeek Or C_FLG_TUESDAY
                     End If
                     If WednesdayCheck.Checked = True Then
-                        .Index = .Index Or C_FLG_WEDNESDAY
+                        .DayOfWeek = .DayOfWeek Or C_FLG_WEDNESDAY
                     End If
                     If ThursdayCheck.Checked = True Then
-                        .Index = .Index Or C_FLG_THURSDAY
+                        .DayOfWeek = .DayOfWeek Or C_FLG_THURSDAY
                     End If
                     If FridayCheck.Checked = True Then
-                        .Index = .Index Or C_FLG_FRIDAY
+                        .DayOfWeek = .DayOfWeek Or C_FLG_FRIDAY
                     End If
                     If SaturdayCheck.Checked = True Then
-                        .Index = .Index Or C_FLG_SATURDAY
+                        .DayOfWeek = .DayOfWeek Or C_FLG_SATURDAY
                     End If
 
                     ' For weekly reservations only the time of day is stored; the days live in
-                    ' Index. No day roll is applied here, so an end earlier than the start is kept
+                    ' DayOfWeek. No day roll is applied here, so an end earlier than the start is kept
                     ' as it is.
                     .StartDate = TimeSerial(Convert.ToInt16(BeginHourNum.Value), Convert.ToInt16(BeginMinuteNum.Value), 0)
                     .EndDate = TimeSerial(Convert.ToInt16(EndHourNum.Value), Convert.ToInt16(EndMinuteNum.Value), 0)
@@ -493,37 +493,37 @@ Friend Class ReserveEditForm
 
             With m_objReserve
                 .Name = notifier.strGetShaped(TitleBox.Text)
-                .Level = WaveQualityBox.SelectedIndex
-                .IsActive = MuteDivisionOption.Checked
-                .IsVisible = TimeDivisionOption.Checked
-                .Offset = Convert.ToInt16(DivisionTimeNum.Value)
+                .WaveQuality = WaveQualityBox.SelectedIndex
+                .SilentSeparate = MuteDivisionOption.Checked
+                .TimeSeparate = TimeDivisionOption.Checked
+                .SeparateTime = Convert.ToInt16(DivisionTimeNum.Value)
                 ' Unchecked is 0 and gives False. Checked and Indeterminate are nonzero and give
                 ' True.
-                .IsArchived = CBool(VolumeCheck.CheckState)
+                .VolumeAdjust = CBool(VolumeCheck.CheckState)
 
                 Select Case CompressBox.SelectedIndex
                     Case 0
                         'なし
-                        .IsDefault = False
-                        .IsShared = False
-                        .IsPinned = False
-                        .Priority = 0
+                        .Mp3Compress = False
+                        .WmaCompress = False
+                        .WaveFileDelete = False
+                        .CompressedQuality = 0
 
                     Case 1
                         'あり
-                        .IsDefault = True
-                        .IsShared = False
-                        .IsPinned = False
-                        ' When conversion is chosen, Priority takes the WAVE quality index. It is
+                        .Mp3Compress = True
+                        .WmaCompress = False
+                        .WaveFileDelete = False
+                        ' When conversion is chosen, CompressedQuality takes the WAVE quality index. It is
                         ' 0 when there is no conversion.
-                        .Priority = WaveQualityBox.SelectedIndex
+                        .CompressedQuality = WaveQualityBox.SelectedIndex
 
                     Case 2
                         'あり 削除
-                        .IsDefault = True
-                        .IsShared = False
-                        .IsPinned = True
-                        .Priority = WaveQualityBox.SelectedIndex
+                        .Mp3Compress = True
+                        .WmaCompress = False
+                        .WaveFileDelete = True
+                        .CompressedQuality = WaveQualityBox.SelectedIndex
                 End Select
 
             End With
@@ -552,13 +552,13 @@ Friend Class ReserveEditForm
             '品質
             WaveQualityBox.Items().Clear()
             ' The eight designer items are replaced by these six. WaveQualityBox indices 0–5 are
-            ' what Level and Priority store.
-            WaveQualityBox.Items().Insert(0, C_CBO_Q_1)
-            WaveQualityBox.Items().Insert(1, C_CBO_Q_2)
-            WaveQualityBox.Items().Insert(2, C_CBO_Q_3)
-            WaveQualityBox.Items().Insert(3, C_CBO_Q_4)
-            WaveQualityBox.Items().Insert(4, C_CBO_Q_5)
-            WaveQualityBox.Items().Insert(5, C_CBO_Q_6)
+            ' what WaveQuality and CompressedQuality store.
+            WaveQualityBox.Items().Insert(C_CBO_Q_INDEX_1, C_CBO_Q_1)
+            WaveQualityBox.Items().Insert(C_CBO_Q_INDEX_2, C_CBO_Q_2)
+            WaveQualityBox.Items().Insert(C_CBO_Q_INDEX_3, C_CBO_Q_3)
+            WaveQualityBox.Items().Insert(C_CBO_Q_INDEX_4, C_CBO_Q_4)
+            WaveQualityBox.Items().Insert(C_CBO_Q_INDEX_5, C_CBO_Q_5)
+            WaveQualityBox.Items().Insert(C_CBO_Q_INDEX_6, C_CBO_Q_6)
 
             CompressBox.Items().Clear()
             CompressBox.Items().Insert(0, C_CBO_MUTE_COMPRESS_1)
@@ -728,7 +728,7 @@ Friend Class ReserveEditForm
         Try
 
             ' The division-time controls are hidden for both non-time options. Their value is
-            ' still saved to Offset in blnEdit.
+            ' still saved to SeparateTime in blnEdit.
             DivisionTimeNum.Visible = False
             DivisionTimeLabel.Visible = False
 

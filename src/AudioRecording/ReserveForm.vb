@@ -23,13 +23,13 @@ Partial Public Class ReserveForm
     Private Const QualityLast As Byte = 5             '== 最後
 
     '== 分割
-    Private Const Almighty As String = "分割しない"                   '分割しない
+    Private Const NoSplit As String = "分割しない"                   '分割しない
     Private Const Silence As String = "無音を検出して分割する"        '無音を検出して分割する
     Private Const EveryMinute As String = "分ごとに分割する"          '分ごとに分割する
 
     '== 調節
-    Private Const False1 As String = "調節しない"                     '調節しない
-    Private Const False2 As String = "調節する"                       '調節する
+    Private Const NoAdjust As String = "調節しない"                     '調節しない
+    Private Const Adjust As String = "調節する"                       '調節する
 
     '== 変換
     Private Const Wav As String = "変換しない"                        '変換しない
@@ -37,8 +37,8 @@ Partial Public Class ReserveForm
     Private Const Wma As String = "WMAファイルへ変換する"             'WMAファイルへ変換する
 
     '== 削除
-    Private Const False3 As String = "削除しない"                     '削除しない
-    Private Const True1 As String = "削除する"                        '削除する
+    Private Const NoDelete As String = "削除しない"                     '削除しない
+    Private Const DoDelete As String = "削除する"                        '削除する
 
     '== ツールバーボタン
     Private Const ButtonAddition As Byte = 0                          '登録
@@ -127,11 +127,11 @@ Partial Public Class ReserveForm
     ''' </summary>
     Private ReadOnly MstrQuality(QualityLast) As String               '音質名称
 
-    Private MbytRecordQuality As Byte
-    Private MbytSplitMode As Byte
-    Private MsngVolumeLevel As Single
-    Private MstrTitleText As String
-    Private MstrSourceText As String
+    Private MbytPowerMode As Byte
+    Private MbytSliceVolume As Byte
+    Private MsngSliceTime As Single
+    Private MstrWorkPath As String
+    Private MstrOutPath As String
 
     Private WithEvents MobjFrmSetReserve As ReserveEditForm          '予約設定フォーム
     Private WithEvents MobjTask As RecordingPipeline                 '録音/変換/圧縮
@@ -143,7 +143,7 @@ Partial Public Class ReserveForm
         MyBase.New()
         InitializeComponent()                                    'デザイナでの初期化コード呼び出し
         ' Attached here rather than with Handles. RefreshWorker_DoWork runs on a thread-pool
-        ' thread when TimSpare calls RunWorkerAsync.
+        ' thread when RefreshSlots calls RunWorkerAsync.
         AddHandler RefreshWorker.DoWork, AddressOf RefreshWorker_DoWork
     End Sub
 
@@ -168,48 +168,48 @@ Partial Public Class ReserveForm
 #End Region
 
 #Region "プロパティ宣言"
-    Public Property RecordQuality() As Byte
+    Public Property PowerMode() As Byte
         Get
-            Return MbytRecordQuality
+            Return MbytPowerMode
         End Get
         Set(ByVal Value As Byte)
-            MbytRecordQuality = Value
+            MbytPowerMode = Value
         End Set
     End Property
 
-    Public Property SplitMode() As Byte
+    Public Property SliceVolume() As Byte
         Get
-            Return MbytSplitMode
+            Return MbytSliceVolume
         End Get
         Set(ByVal Value As Byte)
-            MbytSplitMode = Value
+            MbytSliceVolume = Value
         End Set
     End Property
 
-    Public Property VolumeLevel() As Single
+    Public Property SliceTime() As Single
         Get
-            Return MsngVolumeLevel
+            Return MsngSliceTime
         End Get
         Set(ByVal Value As Single)
-            MsngVolumeLevel = Value
+            MsngSliceTime = Value
         End Set
     End Property
 
-    Public Property TitleText() As String
+    Public Property WorkPath() As String
         Get
-            Return MstrTitleText
+            Return MstrWorkPath
         End Get
         Set(ByVal Value As String)
-            MstrTitleText = Value
+            MstrWorkPath = Value
         End Set
     End Property
 
-    Public Property SourceText() As String
+    Public Property OutPath() As String
         Get
-            Return MstrSourceText
+            Return MstrOutPath
         End Get
         Set(ByVal Value As String)
-            MstrSourceText = Value
+            MstrOutPath = Value
         End Set
     End Property
 #End Region
@@ -427,10 +427,10 @@ Partial Public Class ReserveForm
                     Application.DoEvents()
                     objItem = CType(objListViewItem, ListViewItem)
 
-                    ' Sub-item 10 is the zero-width ColumnId, which holds the reservation's Label
+                    ' Sub-item 10 is the zero-width ColumnId, which holds the reservation's SearchKey
                     ' as its key; KeyColumn names the same index. Every row whose key matches gets
                     ' the new text in column 0, not just the first.
-                    If objItem.SubItems(10).Text = strSubject Then
+                    If objItem.SubItems(KeyColumn).Text = strSubject Then
                         intIndex = ReserveList.Items.IndexOf(objItem)
                         ReserveList.Items(intIndex).Text = strContent
                     End If
@@ -462,57 +462,57 @@ Partial Public Class ReserveForm
 
             '== フォームにセット
             ReserveList.Items.Add(objListViewItem)                            '状態
-            ' Same rule as in OverlapCheck. Example: Index 42 = 2 + 8 + 32 displays as "毎週 月 水 金
+            ' Same rule as in OverlapCheck. Example: DayOfWeek 42 = 2 + 8 + 32 displays as "毎週 月 水 金
             ' ".
-            If objReserve.Index = 0 Then
+            If objReserve.DayOfWeek = 0 Then
                 Dim strDate As String = objReserve.StartDate.ToString("yyyy年MM月dd日 (dddd)")
                 objListViewItem.SubItems.Add(strDate)                         '日付
             Else
-                Dim StrWeek As String = "毎週 " & GetWeek(objReserve.Index)
+                Dim StrWeek As String = "毎週 " & GetWeek(objReserve.DayOfWeek)
                 objListViewItem.SubItems.Add(StrWeek)                         '日付
             End If
             objListViewItem.SubItems.Add(Format(objReserve.StartDate, "HH:mm"))    '開始
             objListViewItem.SubItems.Add(Format(objReserve.EndDate, "HH:mm"))      '終了
             objListViewItem.SubItems.Add(objReserve.Name)                     '題名
-            ' Level indexes MstrQuality, so it must be in the range 0 to QualityLast (5). The
+            ' WaveQuality indexes MstrQuality, so it must be in the range 0 to QualityLast (5). The
             ' names are filled only in ReserveForm_Load.
-            objListViewItem.SubItems.Add(MstrQuality(objReserve.Level))       '音質
-            If objReserve.IsActive = True Then
+            objListViewItem.SubItems.Add(MstrQuality(objReserve.WaveQuality))       '音質
+            If objReserve.SilentSeparate = True Then
                 objListViewItem.SubItems.Add(Silence)                         'ファイル分割
-            ElseIf objReserve.IsVisible = True Then
-                ' Silence splitting (IsActive) takes precedence over timed splitting (IsVisible).
-                ' Example: Offset 30 shows "30分ごとに分割する".
-                objListViewItem.SubItems.Add(CInt(objReserve.Offset) & EveryMinute)
+            ElseIf objReserve.TimeSeparate = True Then
+                ' Silence splitting takes precedence over timed splitting.
+                ' Example: SeparateTime 30 shows "30分ごとに分割する".
+                objListViewItem.SubItems.Add(CInt(objReserve.SeparateTime) & EveryMinute)
             Else
-                objListViewItem.SubItems.Add(Almighty)
+                objListViewItem.SubItems.Add(NoSplit)
             End If
 
-            If objReserve.IsArchived = True Then
-                objListViewItem.SubItems.Add(False2)                          '音量自動調整
+            If objReserve.VolumeAdjust = True Then
+                objListViewItem.SubItems.Add(Adjust)                          '音量自動調整
             Else
-                objListViewItem.SubItems.Add(False1)
+                objListViewItem.SubItems.Add(NoAdjust)
             End If
 
-            ' MP3 (IsDefault) takes precedence over WMA (IsShared). If neither is set, no
+            ' MP3 takes precedence over WMA. If neither is set, no
             ' conversion is shown.
-            If objReserve.IsDefault = True Then
+            If objReserve.Mp3Compress = True Then
                 objListViewItem.SubItems.Add(Mp3)                             'ファイル変換
-            ElseIf objReserve.IsShared = True Then
+            ElseIf objReserve.WmaCompress = True Then
                 objListViewItem.SubItems.Add(Wma)
             Else
                 objListViewItem.SubItems.Add(Wav)
             End If
 
-            If objReserve.IsPinned = True Then
-                objListViewItem.SubItems.Add(True1)                           'WAVEファイル削除
+            If objReserve.WaveFileDelete = True Then
+                objListViewItem.SubItems.Add(DoDelete)                           'WAVEファイル削除
             Else
-                objListViewItem.SubItems.Add(False3)
+                objListViewItem.SubItems.Add(NoDelete)
             End If
 
             ' The key has to be the tenth sub-item added so that it lands at index 10. SetContent,
             ' DeleteCall, ChangeCall and BreakCall read it there, so adding or moving a column
             ' before it shifts that index.
-            objListViewItem.SubItems.Add(objReserve.Label)                    'キー
+            objListViewItem.SubItems.Add(objReserve.SearchKey)                    'キー
 
         Catch ex As Exception
             RaiseEvent ErrorOccurred(ex)                                      'メインフォームにメッセージを通知
@@ -575,7 +575,7 @@ Partial Public Class ReserveForm
             For Each objListViewItem As ListViewItem In ReserveList.SelectedItems
 
                 ReserveList.Items.Remove(objListViewItem)                 '項目削除
-                objSub = objListViewItem.SubItems(10)                     '項目サブアイテム
+                objSub = objListViewItem.SubItems(KeyColumn)                     '項目サブアイテム
                 ' Each reservation is removed by its key, and any pending recording or processing
                 ' for it is flushed as well.
                 MobjReserveDB.RemoveReservation(objSub.Text)              'DBから削除する
@@ -620,7 +620,7 @@ Partial Public Class ReserveForm
                     For Each objListViewItem As ListViewItem In ReserveList.SelectedItems
                         ' With exactly one item selected, the loop runs once and leaves that
                         ' item's key sub-item in objSub.
-                        objSub = objListViewItem.SubItems(10)
+                        objSub = objListViewItem.SubItems(KeyColumn)
                     Next
 
                     '== 録音/編集中の項目は変更できない
@@ -669,7 +669,7 @@ Partial Public Class ReserveForm
 
             '== 選択された録音中止処理
             For Each objListViewItem As ListViewItem In ReserveList.SelectedItems
-                Dim objSub As ListViewItem.ListViewSubItem = objListViewItem.SubItems(10)   'サブアイテム
+                Dim objSub As ListViewItem.ListViewSubItem = objListViewItem.SubItems(KeyColumn)   'サブアイテム
                 MobjTask.FlushPending(objSub.Text)
             Next
 
@@ -681,37 +681,36 @@ Partial Public Class ReserveForm
 
     '******************************************************************************
     '* 機能      録音/変換/圧縮設定
-    '* 関数名    Private Function Recode(ByVal strSubject As String, ByVal objStartTime As Date, ByVal objEndTime As Date) As Boolean
+    '* 関数名    Private Function Record(ByVal strSubject As String, ByVal objStartTime As Date, ByVal objEndTime As Date) As Boolean
     '* 処理      Private,Function
     '* 戻り値 
     '* 機能説明  録音/変換/圧縮を設定します
     '******************************************************************************
-    Private Function Recode(ByVal strSubject As String, ByVal objStartTime As Date, ByVal objEndTime As Date) As Boolean
+    Private Function Record(ByVal strSubject As String, ByVal objStartTime As Date, ByVal objEndTime As Date) As Boolean
 
         Try
-            ' Most settings are copied from the reservation found by key. Channel, Scale, Label
-            ' and Path instead take whatever SplitMode, VolumeLevel, TitleText and SourceText this
-            ' control currently holds.
+            ' Most settings are copied from the reservation found by key. SliceVolume, SliceTime,
+            ' WorkPath and OutPath instead take whatever this control currently holds.
             Dim objReserve As TagHelpers.TagRecord = MobjReserveDB.GetItem(strSubject)  '予約取得
             MobjTask.Title = objReserve.Name                                         '題名
-            MobjTask.Level = objReserve.Level                                        '音質
-            MobjTask.Priority = objReserve.Mode
-            MobjTask.Locked = objReserve.IsActive                                    '無音を検出して分割する
-            MobjTask.Channel = MbytSplitMode
-            MobjTask.Scale = MsngVolumeLevel                                         '無音状態と判断する音の大きさ
-            MobjTask.Muted = objReserve.IsVisible                                    '時間で分割する
-            MobjTask.Offset = objReserve.Offset                                      '分割時間[分毎]
-            MobjTask.Hidden = objReserve.IsArchived                                  '音量自動調整
-            MobjTask.Repeat = objReserve.IsDefault                                   'MP3ファイルへ変換する
-            MobjTask.Selected = objReserve.IsShared                                  'WMAファイルへ変換する
-            MobjTask.Mode = objReserve.Priority
-            MobjTask.Enabled = objReserve.IsPinned                                   'WAVEファイル削除
-            MobjTask.Description = objReserve.Label                                  'キー
-            MobjTask.Label = MstrTitleText
-            MobjTask.Path = MstrSourceText
+            MobjTask.WaveQuality = objReserve.WaveQuality                            '音質
+            MobjTask.DeviceId = objReserve.DeviceId
+            MobjTask.SilentSeparate = objReserve.SilentSeparate                      '無音を検出して分割する
+            MobjTask.SliceVolume = MbytSliceVolume                                   '無音状態と判断する音の大きさ
+            MobjTask.SliceTime = MsngSliceTime                                       '無音状態と判断する時間
+            MobjTask.TimeSeparate = objReserve.TimeSeparate                          '時間で分割する
+            MobjTask.SeparateTime = objReserve.SeparateTime                          '分割時間[分毎]
+            MobjTask.VolumeAdjust = objReserve.VolumeAdjust                          '音量自動調整
+            MobjTask.Mp3Compress = objReserve.Mp3Compress                            'MP3ファイルへ変換する
+            MobjTask.WmaCompress = objReserve.WmaCompress                            'WMAファイルへ変換する
+            MobjTask.CompressedQuality = objReserve.CompressedQuality
+            MobjTask.WaveFileDelete = objReserve.WaveFileDelete                      'WAVEファイル削除
+            MobjTask.SearchKey = objReserve.SearchKey                                'キー
+            MobjTask.WorkPath = MstrWorkPath
+            MobjTask.OutPath = MstrOutPath
             MobjTask.StartTime = objStartTime                                        '録音開始日時
             MobjTask.EndTime = objEndTime                                            '録音終了日時
-            MobjTask.Active = True
+            MobjTask.PlaylistCreate = True
             MobjTask.Visible = False
             ' Called last, after every property above has been assigned for this job.
             MobjTask.PushCurrent()
@@ -741,13 +740,13 @@ Partial Public Class ReserveForm
             strMessage.Append("次の予約と重複しています" & vbCrLf)
             strMessage.Append(objReserve.Name & vbCrLf)
 
-            ' Index 0 marks a one-off reservation, shown with its full date in the current
+            ' DayOfWeek 0 marks a one-off reservation, shown with its full date in the current
             ' culture's long date pattern. Any other value is a weekday bit mask.
-            If objReserve.Index = 0 Then
+            If objReserve.DayOfWeek = 0 Then
                 strMessage.Append(Format(objReserve.StartDate, "Long Date") & vbCrLf)
             Else
                 strMessage.Append("毎週 ")
-                strMessage.Append(GetWeek(objReserve.Index) & vbCrLf)
+                strMessage.Append(GetWeek(objReserve.DayOfWeek) & vbCrLf)
             End If
 
             strMessage.Append(Format(objReserve.StartDate, "HH:mm"))
@@ -894,7 +893,7 @@ Partial Public Class ReserveForm
         Try
             ' Any non-empty result is the key of a conflicting reservation, which OverlapCheck
             ' looks up and displays.
-            Dim strMessage As String = MobjReserveDB.FindOverlappingTitle(objReserve.StartDate, objReserve.EndDate, objReserve.Index, objReserve.Label)     '重複しているかチェック
+            Dim strMessage As String = MobjReserveDB.FindOverlappingTitle(objReserve.StartDate, objReserve.EndDate, objReserve.DayOfWeek, objReserve.SearchKey)     '重複しているかチェック
 
             If String.IsNullOrEmpty(strMessage) Then                      '重複していない場合
                 CreateFromField(objReserve)
@@ -926,8 +925,8 @@ Partial Public Class ReserveForm
         Try
             ' The reservation being edited is removed first so that the overlap check does not
             ' match its own old entry. It is put back below if a conflict is found.
-            MobjReserveDB.RemoveReservation(MobjChangeReserve.Label)
-            strMessage = MobjReserveDB.FindOverlappingTitle(objReserve.StartDate, objReserve.EndDate, objReserve.Index, objReserve.Label)   '重複しているかチェック
+            MobjReserveDB.RemoveReservation(MobjChangeReserve.SearchKey)
+            strMessage = MobjReserveDB.FindOverlappingTitle(objReserve.StartDate, objReserve.EndDate, objReserve.DayOfWeek, objReserve.SearchKey)   '重複しているかチェック
 
             '== 重複していない場合
             If String.IsNullOrEmpty(strMessage) = True Then
@@ -955,7 +954,7 @@ Partial Public Class ReserveForm
                 ' A non-empty result from FindOverlappingTitle is a key that GetItem accepts. An
                 ' empty or Nothing result means no overlap.
                 Dim objResData As TagHelpers.TagRecord = MobjReserveDB.GetItem(strMessage)
-                OverlapCheck(objResData.Label)
+                OverlapCheck(objResData.SearchKey)
             End If
 
             ' Slots are recomputed in both branches because the reservation list was modified
@@ -1028,7 +1027,7 @@ Partial Public Class ReserveForm
             objNowTime = Now
             For Each objRsData In _reservedItems
 
-                ' The stored title, start and end identify the last slot handed to Recode. A slot
+                ' The stored title, start and end identify the last slot handed to Record. A slot
                 ' equal to it is skipped, so a window that spans many one-second ticks is queued
                 ' only once. Example: a 21:00 to 21:30 slot is queued at the 21:00:00 tick and
                 ' skipped on the 1,800 ticks that follow.
@@ -1041,8 +1040,8 @@ Partial Public Class ReserveForm
                         strMinusTitle = objRsData.Title
                         dtMinStartDate = objRsData.Start
                         dtMinStopDate = objRsData.[End]
-                        ' The slot's Title is passed as the key that Recode hands to GetItem.
-                        Recode(objRsData.Title, objRsData.Start, objRsData.[End])    '録音/変換/圧縮設定
+                        ' The slot's Title is passed as the key that Record hands to GetItem.
+                        Record(objRsData.Title, objRsData.Start, objRsData.[End])    '録音/変換/圧縮設定
                     End If
                 End If
             Next
@@ -1189,12 +1188,12 @@ Partial Public Class ReserveForm
 
     '******************************************************************************
     '* 機能      予約時刻更新
-    '* 関数名    Private Sub TimSpare()
+    '* 関数名    Private Sub RefreshSlots()
     '* 処理      Private,Sub
     '* 戻り値 
     '* 機能説明  予約時刻を更新して後処理を開始します
     '******************************************************************************
-    Private Sub TimSpare() Handles MobjTask.ConversionDrained, MobjTask.ProcessingFinished
+    Private Sub RefreshSlots() Handles MobjTask.ConversionDrained, MobjTask.ProcessingFinished
 
         Try
             ' Slots are computed relative to the current time, so they are rebuilt whenever a job
@@ -1225,12 +1224,12 @@ Partial Public Class ReserveForm
     Private Sub RefreshWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
 
         Try
-            If MbytRecordQuality = PowerNone OrElse MobjTask.HasPending() Then
+            If MbytPowerMode = PowerNone OrElse MobjTask.HasPending() Then
                 Exit Sub
             End If
 
             Dim intAction As CountdownForm.PowerAction
-            Select Case MbytRecordQuality
+            Select Case MbytPowerMode
                 Case PowerOff
                     RaiseEvent MessageRaised(MsgPowerOff)
                     intAction = CountdownForm.PowerAction.PowerOff
@@ -1282,12 +1281,12 @@ Partial Public Class ReserveForm
 
     '******************************************************************************
     '* 機能      予約データのエラー通知
-    '* 関数名    Private Sub DownLoadState(ByVal objException As Exception)
+    '* 関数名    Private Sub ReserveDBError(ByVal objException As Exception)
     '* 処理      Private,Sub
     '* 戻り値 
     '* 機能説明  予約データのエラーをメインフォームに通知します
     '******************************************************************************
-    Private Sub DownLoadState(ByVal objException As Exception) Handles MobjReserveDB.ErrorRaised
+    Private Sub ReserveDBError(ByVal objException As Exception) Handles MobjReserveDB.ErrorRaised
 
         ' Exceptions thrown by ErrorOccurred handlers are swallowed here.
         Try

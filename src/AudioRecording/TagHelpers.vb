@@ -6,25 +6,22 @@ Public Module TagHelpers
     ''' </summary>
     Public Structure TagRecord
         Public IsEnabled As Boolean
-        Public Name As String '' ファイル名
-        Public Index As Integer '' サイズ
-        Public StartDate As Date '' 更新日（加工済み)
-        Public EndDate As Date '' 更新日
-        Public Level As Byte '' コメント有無（１：コメ有り）
-        Public IsActive As Boolean '' ロック
-        Public IsVisible As Boolean '' フェード
-        Public Offset As Short '' 音量（％）
-        Public IsArchived As Boolean '' 無音ﾄﾘﾐﾝｸﾞ
-        Public IsDefault As Boolean '' 日付情報
-        Public IsShared As Boolean '' webFile
-        ''' <summary>
-        ''' Byte allows 0-255. Nothing here limits it to the listed codes.
-        ''' </summary>
-        Public Priority As Byte '' webFile接続（0=取得開始までは初期無効にしておきたい。), 1=取得開始,2=取得完了,3=キャンセル）
-        Public IsPinned As Boolean '' 重複メモリー（Boolean型）アウトオブメモリー発生対応
-        Public Label As String '' comment
-        Public Mode As Byte '' 所有者UID（0=管理者)
-        Public Flags As Byte '' WEB送信音声データ有無フラグ(0=無し, 1=有り, 2=登録中, 3=取得中)
+        Public Name As String '' 題名
+        Public DayOfWeek As Integer '' 開始曜日
+        Public StartDate As Date '' 開始日時
+        Public EndDate As Date '' 終了日時
+        Public WaveQuality As Byte '' WAVE音質
+        Public SilentSeparate As Boolean '' 無音検出分割か
+        Public TimeSeparate As Boolean '' 時間指定分割か
+        Public SeparateTime As Short '' 分割時間
+        Public VolumeAdjust As Boolean '' 自動音量調節か
+        Public Mp3Compress As Boolean '' MP3圧縮か
+        Public WmaCompress As Boolean '' WMA圧縮か
+        Public CompressedQuality As Byte '' 圧縮音質
+        Public WaveFileDelete As Boolean '' WAVEファイル削除か
+        Public SearchKey As String '' 検索キー
+        Public DeviceId As Byte '' デバイスID
+        Public RemoconChannel As Byte '' 学習リモコンチャンネル
     End Structure
 
 

@@ -47,8 +47,8 @@ Partial Friend Class WaveRecorder
     Private Const fCancel As Byte = &H4 'キャンセル
     Private Const fError As Byte = &H8 'エラー･中断
 
-    Private alphState As Byte = cWait
-    Private almTarget As TrackTags = Nothing
+    Private bytState As Byte = cWait
+    Private typTarget As TrackTags = Nothing
     Private arrRecNames As List(Of String) = Nothing
 
 
@@ -101,9 +101,9 @@ Partial Friend Class WaveRecorder
 
         Try
 
-            ' This tests only the cBusy bit of alphState, not an exact state value.
+            ' This tests only the cBusy bit of bytState, not an exact state value.
             If (MobjRec IsNot Nothing) _
-            AndAlso ((alphState And cBusy) <> 0) Then
+            AndAlso ((bytState And cBusy) <> 0) Then
 
                 blnResult = True
 
@@ -130,8 +130,8 @@ Partial Friend Class WaveRecorder
         Try
 
             If (MobjRec IsNot Nothing) _
-            AndAlso (((alphState And cBusy) <> 0) _
-            And (strName = almTarget.Comment)) Then
+            AndAlso (((bytState And cBusy) <> 0) _
+            And (strName = typTarget.SearchKey)) Then
 
                 blnResult = True
 
@@ -157,7 +157,7 @@ Partial Friend Class WaveRecorder
 
             ' The value 5 (cWait Or fCancel) is no longer cBusy, so the wait loop in Start ends on
             ' its next pass, and the fCancel bit makes Start report the cancellation.
-            alphState = cWait Or fCancel
+            bytState = cWait Or fCancel
 
         Catch ex As Exception
 
@@ -175,16 +175,16 @@ Partial Friend Class WaveRecorder
 
         Try
 
-            alphState = cBusy
+            bytState = cBusy
             ' The list holds every file of this recording in order, including each new file
             ' started after the 2 GB limit.
             arrRecNames.Clear()
 
-            almTarget = objTarget
+            typTarget = objTarget
 
             'サウンドカード設定パラメータをセット
 
-            Select Case almTarget.TrackNumber
+            Select Case typTarget.WaveQuality
 
                 Case 0
                     '22050Hz / mono / 16bits
@@ -237,11 +237,11 @@ Partial Friend Class WaveRecorder
             End Select
 
             '録音フラグセット
-            MobjRec.Flags = almTarget.DiscNumber
+            MobjRec.Flags = typTarget.DeviceId
 
             '録音データセット
             Dim strWav As String = IO.Path.Combine( _
-                                    path1:=almTarget.Artist, _
+                                    path1:=typTarget.WorkPath, _
                                     path2:=Now.ToString(MessageFormatWavFileDate)) _
                                     & MessageWavFileExtension
 
@@ -255,44 +255,44 @@ Partial Friend Class WaveRecorder
             MobjRec.StartRecording()
 
             RaiseEvent MessageRaised(MessageBeginRecording)
-            ' RecordedDate is used as the scheduled end time, and the wait loop below runs until
+            ' EndTime is the scheduled end time, and the wait loop below runs until
             ' it passes.
-            RaiseEvent MessageRaised(MessageEndTime + almTarget.RecordedDate.ToShortTimeString + MessageEnd)
-            RaiseEvent StatusRaised(MessageNowRecording, almTarget.Comment)
+            RaiseEvent MessageRaised(MessageEndTime + typTarget.EndTime.ToShortTimeString + MessageEnd)
+            RaiseEvent StatusRaised(MessageNowRecording, typTarget.SearchKey)
 
             '録音終了時刻まで待機
-            While (Now <= almTarget.RecordedDate) _
-            And (alphState = cBusy)
+            While (Now <= typTarget.EndTime) _
+            And (bytState = cBusy)
                 ' DoEvents lets pending form messages run during this loop, so a Cancel call from
-                ' the form can change alphState and end the wait.
+                ' the form can change bytState and end the wait.
                 Windows.Forms.Application.DoEvents()
                 ' The loop polls about twice a second, and the status label is refreshed on each
                 ' pass.
                 Threading.Thread.Sleep(500)
-                RaiseEvent StatusRaised(MessageNowRecording, almTarget.Comment)
+                RaiseEvent StatusRaised(MessageNowRecording, typTarget.SearchKey)
             End While
 
             '録音終了
             MobjRec.Stop()
-            ' Keywords receives every file path, so the completion handler gets all parts of a
+            ' RecordedFiles receives every file path, so the completion handler gets all parts of a
             ' recording that was split at 2 GB.
-            almTarget.Keywords = Me.arrRecNames.ToArray()
+            typTarget.RecordedFiles = Me.arrRecNames.ToArray()
 
             '結果表示
-            If (alphState And fRecording) <> 0 Then
-                RaiseEvent StatusRaised(MessageEndRecording, almTarget.Comment)
+            If (bytState And fRecording) <> 0 Then
+                RaiseEvent StatusRaised(MessageEndRecording, typTarget.SearchKey)
                 RaiseEvent MessageRaised(MessageEndedRecording)
-                ' This is raised only after Keywords has been filled.
-                RaiseEvent CompletedRaised(almTarget)
+                ' This is raised only after RecordedFiles has been filled.
+                RaiseEvent CompletedRaised(typTarget)
             End If
 
-            If (alphState And fCancel) <> 0 Then
-                RaiseEvent StatusRaised(MessageCancel, almTarget.Comment)
+            If (bytState And fCancel) <> 0 Then
+                RaiseEvent StatusRaised(MessageCancel, typTarget.SearchKey)
                 RaiseEvent MessageRaised(MessageCanceled)
             End If
 
             '待機状態に戻す
-            alphState = cWait
+            bytState = cWait
 
         Catch ex As Exception
 
@@ -313,7 +313,7 @@ Partial Friend Class WaveRecorder
             MobjRec.Stop()
 
             Dim strNew As String = IO.Path.Combine( _
-                                    path1:=almTarget.Artist, _
+                                    path1:=typTarget.WorkPath, _
                                     path2:=Now.ToString(MessageFormatWavFileDate)) _
                                     & MessageWavFileExtension
 
@@ -356,12 +356,12 @@ Partial Friend Class WaveRecorder
 
         Try
 
-            RaiseEvent StatusRaised(MessageError, almTarget.Comment)
+            RaiseEvent StatusRaised(MessageError, typTarget.SearchKey)
             RaiseEvent MessageRaised(ex.Message & vbCrLf & ex.StackTrace)
 
             ' The value 9 (cWait Or fError) ends the wait loop in Start, and neither the
             ' completion branch nor the cancel branch fires.
-            alphState = cWait Or fError
+            bytState = cWait Or fError
 
         Catch inEx As Exception
 
@@ -375,13 +375,13 @@ Partial Friend Class WaveRecorder
 
         Try
 
-            Me.almTarget = Nothing
+            Me.typTarget = Nothing
             ' Start and the size-limit handler use MobjRec and arrRecNames without null checks, so
             ' both must be created here.
             Me.MobjRec = New AudioRecorder
             Me.arrRecNames = New List(Of String)
 
-            alphState = cWait
+            bytState = cWait
 
         Catch ex As Exception
 
@@ -418,7 +418,7 @@ Partial Friend Class WaveRecorder
 
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
 
-        If almdDisposedValue = False Then
+        If blnDisposedValue = False Then
 
             If disposing Then
 
@@ -429,13 +429,13 @@ Partial Friend Class WaveRecorder
         End If
 
         ' The flag is set on every call, so repeated Dispose calls do nothing.
-        almdDisposedValue = True
+        blnDisposedValue = True
 
     End Sub
 
 #Region " IDisposable Support "
 
-    Private almdDisposedValue As Boolean
+    Private blnDisposedValue As Boolean
     ' 重複する呼び出しを検出するには
     ' IDisposable
 

@@ -394,13 +394,13 @@ Partial Friend Class MainForm
         Me.ReserveView.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ReserveView.Location = New System.Drawing.Point(0, 0)
         Me.ReserveView.Name = "RsvMain"
-        Me.ReserveView.SourceText = Nothing
-        Me.ReserveView.RecordQuality = 0
+        Me.ReserveView.OutPath = Nothing
+        Me.ReserveView.PowerMode = 0
         Me.ReserveView.Size = New System.Drawing.Size(638, 232)
-        Me.ReserveView.VolumeLevel = 0.0!
-        Me.ReserveView.SplitMode = 0
+        Me.ReserveView.SliceTime = 0.0!
+        Me.ReserveView.SliceVolume = 0
         Me.ReserveView.TabIndex = 6
-        Me.ReserveView.TitleText = Nothing
+        Me.ReserveView.WorkPath = Nothing
         '
         'FileView
         '

@@ -110,7 +110,7 @@ Friend Class MainForm
     Private Const PRE_PROCESS_MODE_HIBERNATION As Byte = 3
 
     Private mGdtData As AppSettings                         'グローバルプロジェクトデータ
-    Private mGenPlaysound As ReserveManager = Nothing
+    Private mReserveManager As ReserveManager = Nothing
     Private WithEvents MobjOption As OptionsForm
     Private WithEvents MobjSyncTime As NtpSyncForm
 
@@ -272,9 +272,7 @@ Friend Class MainForm
                         Me.mGdtData.PowerMode = CByte(strGetPowerManageMode)
                     End If
 
-                    ' RecordQuality always receives the same value as PowerMode, here and in every
-                    ' power menu handler.
-                    Me.ReserveView.RecordQuality = Me.mGdtData.PowerMode
+                    Me.ReserveView.PowerMode = Me.mGdtData.PowerMode
                     '次回起動時に終了時の状態(チェックマーク位置)で起動するようにする
                     Select Case Me.mGdtData.PowerMode
                         Case PRE_PROCESS_MODE_END
@@ -325,13 +323,12 @@ Friend Class MainForm
                 End If
 
                 ' Both branches end here, so ReserveView gets the current values even without an
-                ' INI. SliceTime goes to VolumeLevel and SliceVolume to SplitMode, the same
-                ' pairing used in OptionOKClick.
-                Me.ReserveView.VolumeLevel = Me.mGdtData.SliceTime
-                Me.ReserveView.SplitMode = Me.mGdtData.SliceVolume
+                ' INI.
+                Me.ReserveView.SliceTime = Me.mGdtData.SliceTime
+                Me.ReserveView.SliceVolume = Me.mGdtData.SliceVolume
 
-                Me.ReserveView.TitleText = Me.mGdtData.WorkPath
-                Me.ReserveView.SourceText = Me.mGdtData.OutPath
+                Me.ReserveView.WorkPath = Me.mGdtData.WorkPath
+                Me.ReserveView.OutPath = Me.mGdtData.OutPath
             End Using
 
         Catch ex As Exception
@@ -450,8 +447,8 @@ Friend Class MainForm
             ' end of Load, so the designer size never appears first.
             Me.Hide()
 
-            Me.mGenPlaysound = New ReserveManager()
-            Me.mGenPlaysound.Initialize()
+            Me.mReserveManager = New ReserveManager()
+            Me.mReserveManager.Initialize()
 
             ' The log path must be set before LoadLog and the first AddLogEntry, so that earlier
             ' entries are loaded and the start entry goes to log.txt in the startup folder.
@@ -598,10 +595,10 @@ Friend Class MainForm
     Private Sub MnuReserveExecNone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuReserveExecNone.Click
         Try
 
-            ' PowerMode, RecordQuality and the four menu checks change together. The mode is saved
+            ' PowerMode, ReserveView's PowerMode and the four menu checks change together. The mode is saved
             ' to the INI at close.
             Me.mGdtData.PowerMode = PRE_PROCESS_MODE_END
-            Me.ReserveView.RecordQuality = Me.mGdtData.PowerMode
+            Me.ReserveView.PowerMode = Me.mGdtData.PowerMode
             Me.MenuReserveExecNone.Checked = True
             Me.MenuReserveExecPowerOff.Checked = False
             Me.MenuReserveExecStandby.Checked = False
@@ -618,7 +615,7 @@ Friend Class MainForm
         Try
 
             Me.mGdtData.PowerMode = PRE_PROCESS_MODE_POWER_OFF
-            Me.ReserveView.RecordQuality = Me.mGdtData.PowerMode
+            Me.ReserveView.PowerMode = Me.mGdtData.PowerMode
 
             Me.MenuReserveExecNone.Checked = False
             Me.MenuReserveExecPowerOff.Checked = True
@@ -636,7 +633,7 @@ Friend Class MainForm
         Try
 
             Me.mGdtData.PowerMode = PRE_PROCESS_MODE_STANDBY
-            Me.ReserveView.RecordQuality = Me.mGdtData.PowerMode
+            Me.ReserveView.PowerMode = Me.mGdtData.PowerMode
 
             Me.MenuReserveExecNone.Checked = False
             Me.MenuReserveExecPowerOff.Checked = False
@@ -655,7 +652,7 @@ Friend Class MainForm
         Try
 
             Me.mGdtData.PowerMode = PRE_PROCESS_MODE_HIBERNATION
-            Me.ReserveView.RecordQuality = Me.mGdtData.PowerMode
+            Me.ReserveView.PowerMode = Me.mGdtData.PowerMode
 
             Me.MenuReserveExecNone.Checked = False
             Me.MenuReserveExecPowerOff.Checked = False
@@ -809,16 +806,16 @@ Friend Class MainForm
     '*** <summary>オプションメニュー 選択</summary>
     Public Sub OnOptionClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuToolOption.Click
         Try
-            Dim intData As OptionsForm.SplitSettings
+            Dim typData As OptionsForm.SplitSettings
 
             ' The dialog is seeded with the current values each time it opens. Changes come back
             ' only through OptionsAccepted.
-            intData.WorkFolderPath = Me.mGdtData.WorkPath
-            intData.OutputFolderPath = Me.mGdtData.OutPath
-            intData.SilenceSeconds = Me.mGdtData.SliceTime
-            intData.SilenceVolume = Me.mGdtData.SliceVolume
+            typData.WorkFolderPath = Me.mGdtData.WorkPath
+            typData.OutputFolderPath = Me.mGdtData.OutPath
+            typData.SilenceSeconds = Me.mGdtData.SliceTime
+            typData.SilenceVolume = Me.mGdtData.SliceVolume
 
-            Me.MobjOption.Settings = intData
+            Me.MobjOption.Settings = typData
             Me.MobjOption.ShowDialog()
 
         Catch ex As Exception
@@ -1050,17 +1047,17 @@ Friend Class MainForm
         Try
 
             ' Folders chosen here are not created or checked now. The next start does that.
-            Dim intData As OptionsForm.SplitSettings = Me.MobjOption.Settings
+            Dim typData As OptionsForm.SplitSettings = Me.MobjOption.Settings
 
-            Me.mGdtData.WorkPath = intData.WorkFolderPath
-            Me.mGdtData.OutPath = intData.OutputFolderPath
-            Me.mGdtData.SliceTime = intData.SilenceSeconds
-            Me.mGdtData.SliceVolume = intData.SilenceVolume
+            Me.mGdtData.WorkPath = typData.WorkFolderPath
+            Me.mGdtData.OutPath = typData.OutputFolderPath
+            Me.mGdtData.SliceTime = typData.SilenceSeconds
+            Me.mGdtData.SliceVolume = typData.SilenceVolume
 
-            Me.ReserveView.VolumeLevel = Me.mGdtData.SliceTime
-            Me.ReserveView.SplitMode = Me.mGdtData.SliceVolume
-            Me.ReserveView.TitleText = Me.mGdtData.WorkPath
-            Me.ReserveView.SourceText = Me.mGdtData.OutPath
+            Me.ReserveView.SliceTime = Me.mGdtData.SliceTime
+            Me.ReserveView.SliceVolume = Me.mGdtData.SliceVolume
+            Me.ReserveView.WorkPath = Me.mGdtData.WorkPath
+            Me.ReserveView.OutPath = Me.mGdtData.OutPath
 
             ' Closing a dialog shown with ShowDialog does not dispose it, so the same instance can be
             ' shown again; unlike Hide, Close also re-enables the main window under Mono.
