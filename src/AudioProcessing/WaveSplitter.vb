@@ -94,7 +94,7 @@ Partial Friend Class WaveSplitter
 #Region " 非公開変数の定義 "
 
     'process
-    Private _processFlg As Boolean
+    Private _stopFlg As Boolean
     Private _processCnt As Long
     Private _totalCnt As Long
 
@@ -176,7 +176,7 @@ Partial Friend Class WaveSplitter
     ''' </summary>
     Friend Sub RequestStop()
         Try
-            _processFlg = True
+            _stopFlg = True
         Catch ex As Exception
             Throw
         End Try
@@ -222,7 +222,7 @@ Partial Friend Class WaveSplitter
             maxFull = 0
             posData = 0
 
-            _processFlg = False
+            _stopFlg = False
             _processCnt = 0
             _totalCnt = 0
 
@@ -325,10 +325,10 @@ Partial Friend Class WaveSplitter
                 processCnt += sliceCnt
                 _processCnt += sliceCnt
 
-            Loop While readCnt > 0 And processCnt < totalCnt And Not _processFlg
+            Loop While readCnt > 0 And processCnt < totalCnt And Not _stopFlg
 
             ' A stop during the peak scan leaves before any destination file is created.
-            If _processFlg Then
+            If _stopFlg Then
                 If Not sStream Is Nothing Then
                     sStream.Close()
                     sStream.Dispose()
@@ -409,7 +409,7 @@ Partial Friend Class WaveSplitter
                         _processCnt += sliceCnt
                     End If
 
-                Loop While readCnt > 0 And processCnt < totalCnt And Not _processFlg
+                Loop While readCnt > 0 And processCnt < totalCnt And Not _stopFlg
 
                 ' The header size field is 32-bit, so the byte count is capped to fit.
                 If processCnt > Integer.MaxValue Then
@@ -439,7 +439,7 @@ Partial Friend Class WaveSplitter
 
             ' Also reached when a stop arrives during the rewrite pass. The partial output still
             ' gets a consistent header before this event fires.
-            If _processFlg Then
+            If _stopFlg Then
                 RaiseEvent Completed()
             End If
 
@@ -509,7 +509,7 @@ Partial Friend Class WaveSplitter
             dFolderPath = System.IO.Path.GetDirectoryName(srcPath)
             dNamePath = System.IO.Path.GetFileNameWithoutExtension(srcPath)
 
-            _processFlg = False
+            _stopFlg = False
             _processCnt = 0
             _totalCnt = 0
 
@@ -627,7 +627,7 @@ Partial Friend Class WaveSplitter
                 processCnt += readCnt
                 _processCnt = processCnt
 
-            Loop While readCnt > 0 And Not _processFlg
+            Loop While readCnt > 0 And Not _stopFlg
 
             header.OutputDataSize = currentPos
             WriteEndHeader(dWriter, header)
@@ -655,7 +655,7 @@ Partial Friend Class WaveSplitter
 
             dFileInfo = Nothing
 
-            If _processFlg Then
+            If _stopFlg Then
                 RaiseEvent Completed()
             End If
 
@@ -738,7 +738,7 @@ Partial Friend Class WaveSplitter
             zeroMono = 0
             maxSub = 0
 
-            _processFlg = False
+            _stopFlg = False
             _processCnt = 0
             _totalCnt = 0
 
@@ -909,7 +909,7 @@ Partial Friend Class WaveSplitter
 
                 End If
 
-            Loop While readCnt > 0 And Not _processFlg
+            Loop While readCnt > 0 And Not _stopFlg
 
             header.OutputDataSize = writeSize
             WriteEndHeader(dWriter, header)
@@ -937,7 +937,7 @@ Partial Friend Class WaveSplitter
 
             dFileInfo = Nothing
 
-            If _processFlg Then
+            If _stopFlg Then
                 RaiseEvent Completed()
             End If
 

@@ -573,14 +573,14 @@ Friend Class ReserveEditForm
 
 #Region "'フォーム引数"
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ReserveEditForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
     '--------------------------------------------------------------------------------
     ' フォームのクローズイベントを捕捉します
     '--------------------------------------------------------------------------------
-    Private Sub Form1_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
+    Private Sub ReserveEditForm_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
 
         Try
 

@@ -34,8 +34,8 @@ Public Class OptionsForm
         Dim SilenceVolume As Integer
     End Structure
 
-    Private Lst_In As SplitSettings
-    Private Lst_Out As SliceDraft
+    Private mSettings As SplitSettings
+    Private mDraft As SliceDraft
 #End Region
 
 #Region "イベント"
@@ -49,10 +49,10 @@ Public Class OptionsForm
 #Region "プロパティ"
     Public Property Settings() As SplitSettings
         Get
-            Settings = Lst_In
+            Settings = mSettings
         End Get
         Set(value As SplitSettings)
-            Lst_In = value
+            mSettings = value
         End Set
     End Property
 #End Region
@@ -60,12 +60,12 @@ Public Class OptionsForm
 #Region "イベントプロシージャ"
     Private Sub Form_Load(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles MyBase.Load
         Try
-            Lst_Out.SilenceSeconds = Lst_In.SilenceSeconds
-            Lst_Out.SilenceVolume = Lst_In.SilenceVolume
-            WorkFolderBox.Text = Lst_In.WorkFolderPath
-            OutFolderBox.Text = Lst_In.OutputFolderPath
-            SliceTimeTrack.Value = CInt(Lst_Out.SilenceSeconds / FORM_MIN_SLICE_TIME)
-            SliceVolumeTrack.Value = Lst_Out.SilenceVolume
+            mDraft.SilenceSeconds = mSettings.SilenceSeconds
+            mDraft.SilenceVolume = mSettings.SilenceVolume
+            WorkFolderBox.Text = mSettings.WorkFolderPath
+            OutFolderBox.Text = mSettings.OutputFolderPath
+            SliceTimeTrack.Value = CInt(mDraft.SilenceSeconds / FORM_MIN_SLICE_TIME)
+            SliceVolumeTrack.Value = mDraft.SilenceVolume
             SliceTimeTrack_Scroll(SliceTimeTrack, New System.EventArgs())
             SliceVolumeTrack_Scroll(SliceVolumeTrack, New System.EventArgs())
             Refresh()
@@ -123,12 +123,12 @@ Public Class OptionsForm
             Dim Status_IN As Boolean = IsValidFolder(StrInp, FORM_STR07)
             Dim Status_OUT As Boolean = IsValidFolder(StrOut, FORM_STR08)
             If Status_IN And Status_OUT Then
-                Lst_Out.SilenceSeconds = SliceTimeTrack.Value * FORM_MIN_SLICE_TIME
-                Lst_Out.SilenceVolume = SliceVolumeTrack.Value
-                Lst_In.WorkFolderPath = StrInp
-                Lst_In.OutputFolderPath = StrOut
-                Lst_In.SilenceSeconds = Lst_Out.SilenceSeconds
-                Lst_In.SilenceVolume = CByte(Lst_Out.SilenceVolume)
+                mDraft.SilenceSeconds = SliceTimeTrack.Value * FORM_MIN_SLICE_TIME
+                mDraft.SilenceVolume = SliceVolumeTrack.Value
+                mSettings.WorkFolderPath = StrInp
+                mSettings.OutputFolderPath = StrOut
+                mSettings.SilenceSeconds = mDraft.SilenceSeconds
+                mSettings.SilenceVolume = CByte(mDraft.SilenceVolume)
                 OptionsTabs.SelectedTab = FolderTab
                 RaiseEvent OptionsAccepted()
             End If
@@ -161,20 +161,19 @@ Public Class OptionsForm
 #End Region
 
 #Region "関数"
-    Private Function IsValidFolder(StrPosX As String, StrPosT As String) As Boolean
+    Private Function IsValidFolder(strPath As String, strCaption As String) As Boolean
         IsValidFolder = True
         Try
-            StrPosX = Trim(StrPosX)
-            Dim strWork As String = StrPosX
-            Dim LenSjis As Integer = System.Text.Encoding.GetEncoding(932).GetByteCount(strWork)
+            strPath = Trim(strPath)
+            Dim LenSjis As Integer = System.Text.Encoding.GetEncoding(932).GetByteCount(strPath)
             If LenSjis > LEN_PATH Then
-                MessageBox.Show(StrPosT & FORM_STR11, StrPosT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(strCaption & FORM_STR11, strCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 IsValidFolder = False
             ElseIf LenSjis = 0 Then
-                MessageBox.Show(StrPosT & FORM_STR12, StrPosT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(strCaption & FORM_STR12, strCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 IsValidFolder = False
-            ElseIf Not My.Computer.FileSystem.DirectoryExists(strWork) Then
-                MessageBox.Show(StrPosT & FORM_STR09, StrPosT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ElseIf Not My.Computer.FileSystem.DirectoryExists(strPath) Then
+                MessageBox.Show(strCaption & FORM_STR09, strCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 IsValidFolder = False
             End If
         Catch ex As Exception

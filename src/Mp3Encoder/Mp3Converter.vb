@@ -33,13 +33,13 @@ Partial Public Class Mp3Converter
     ''' wavデータ長さ
     ''' </summary>
     ''' <remarks></remarks>
-    Private sWaveDataLen As Long = 0
+    Private mWaveDataLen As Long = 0
 
     ''' <summary>
     ''' 進捗状況(0 - 100)
     ''' </summary>
     ''' <remarks></remarks>
-    Private sProgress As Single = 0.0F
+    Private mProgress As Single = 0.0F
 
     Private mIsStop As Boolean
 
@@ -57,7 +57,7 @@ Partial Public Class Mp3Converter
     ' ####################################
     Public Function GetProgress() As Single
         ' 進捗率を返す
-        Return sProgress
+        Return mProgress
     End Function
 
     ''' <summary>
@@ -70,14 +70,14 @@ Partial Public Class Mp3Converter
             mIsStop = True
             mAbort = False
 
-            sWaveDataLen = 0
-            sProgress = 0.0F
+            mWaveDataLen = 0
+            mProgress = 0.0F
 
             Using reader As New AudioFileReader(wavFileName)
                 Using lw As New LameMP3FileWriter(mp3FileName, reader.WaveFormat, bitrate, Nothing)
                     ' Asks LAME to report progress at most every 500 ms.
                     lw.MinProgressTime = LAME_MAX_MILLISEC
-                    sWaveDataLen = reader.Length
+                    mWaveDataLen = reader.Length
 
                     AddHandler lw.OnProgress, AddressOf Writer_OnProgress
 
@@ -131,7 +131,7 @@ Partial Public Class Mp3Converter
         Try
 
             ' VB "/" divides as Double. Example: 250,000 of 1,000,000 bytes gives 25.
-            sProgress = CSng(inBytes * 100 / sWaveDataLen)
+            mProgress = CSng(inBytes * 100 / mWaveDataLen)
 
         Catch
             Throw
