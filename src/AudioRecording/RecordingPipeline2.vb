@@ -48,11 +48,9 @@ Friend Class RecordingPipeline2 : Implements IDisposable
     Private Const c_str分ごとに分割します = "分ごとに分割します"
     Private Const c_str時間指定分割終了 = "時間指定分割が終了しました"
     Private Const c_str分割数は = "分割数は"
-    Private Const c_strです2 = "です"
     Private Const c_str無音検出分割開始 = "無音検出分割を開始します"
     Private Const c_str無音検出分割終了 = "無音検出分割が終了しました"
     Private Const c_str無音分割数は = "分割数は"
-    Private Const c_strです3 = "です"
     Private Const c_str音量自動調節開始 = "音量自動調節を開始します"
     Private Const c_str音量自動調節終了 = "音量自動調節が終了しました"
     Private Const c_str入力 = "入力:"
@@ -304,7 +302,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
             Next
 
             RaiseEvent MessageReceived(c_str時間指定分割終了)
-            RaiseEvent MessageReceived(c_str分割数は & (lstResult.Count - 1) & c_strです2)
+            RaiseEvent MessageReceived(c_str分割数は & (lstResult.Count - 1) & c_strです)
         Catch ex As Exception
             Me.P例外発生(ex)
         End Try
@@ -348,7 +346,7 @@ Friend Class RecordingPipeline2 : Implements IDisposable
             Next
 
             RaiseEvent MessageReceived(c_str無音検出分割終了)
-            RaiseEvent MessageReceived(c_str無音分割数は & (lstResult.Count - 1) & c_strです3)
+            RaiseEvent MessageReceived(c_str無音分割数は & (lstResult.Count - 1) & c_strです)
         Catch ex As Exception
             Me.P例外発生(ex)
         End Try

@@ -109,7 +109,7 @@ Namespace AudioRecording
 
         Public Function GetItem(ByVal keyString As String) As TagHelpers.TagRecord
 
-            Dim ret As TagHelpers.TagRecord = CType(Nothing, TagHelpers.TagRecord)
+            Dim ret As TagHelpers.TagRecord = Nothing
 
             Try
                 ' An unknown key raises ErrorRaised and returns the default record.
@@ -124,7 +124,7 @@ Namespace AudioRecording
 
         Public Function GetItem(ByVal index As Integer) As TagHelpers.TagRecord
 
-            Dim ret As TagHelpers.TagRecord = CType(Nothing, TagHelpers.TagRecord)
+            Dim ret As TagHelpers.TagRecord = Nothing
 
             ' Collection indexes start at 1; an index out of range returns the default record
             ' without raising ErrorRaised.
@@ -420,7 +420,7 @@ Namespace AudioRecording
                     ' parsed the same way, so the file loads reliably only under the culture that
                     ' saved it. A value that fails to convert stops the load at that row.
                     itemData.IsEnabled = CType(text(0), Boolean)
-                    itemData.Name = CType(text(1), String)
+                    itemData.Name = text(1)
                     itemData.DayOfWeek = CType(text(2), Integer)
                     itemData.StartDate = CType(text(3), DateTime)
                     itemData.EndDate = CType(text(4), DateTime)
@@ -433,7 +433,7 @@ Namespace AudioRecording
                     itemData.WmaCompress = CType(text(11), Boolean)
                     itemData.CompressedQuality = CType(text(12), Byte)
                     itemData.WaveFileDelete = CType(text(13), Boolean)
-                    itemData.SearchKey = CType(text(14), String)
+                    itemData.SearchKey = text(14)
                     itemData.DeviceId = CType(text(15), Byte)
                     itemData.RemoconChannel = CType(text(16), Byte)
 

@@ -62,7 +62,6 @@ Friend Class ReserveEditForm
     Private Const C_MSG_WARNING_WEEK = "曜日を指定してください"
 
     Private Const C_MSG_TIME = "時刻"
-    Private Const C_MSG_TIME_2 = "時刻"
     Private Const C_MSG_TITLE = "題名"
     Private Const C_MSG_IGNITION = "想定外予約"
     Private Const C_MSG_WEEK = "曜日"
@@ -403,7 +402,7 @@ Friend Class ReserveEditForm
             ' Equal times are rejected because they would give zero length. An end before the
             ' start is allowed and treated as crossing midnight.
             If CDate(strTimeBegin) = CDate(strTimeEnd) Then
-                MessageBox.Show(C_MSG_WARNING_TIME_DUPLICATION, C_MSG_TIME_2, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show(C_MSG_WARNING_TIME_DUPLICATION, C_MSG_TIME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Try
             End If
 
