@@ -9,7 +9,7 @@ Namespace AudioRecording
         Private Const cnsPowerOff As String = "秒後にパワーオフを実行します"
         Private Const cnsStandBy As String = "秒後にスタンバイを実行します"
         Private Const cnsHibernate As String = "秒後に休止状態を実行します"
-        Private idxCnt As Integer
+        Private intRemainSecond As Integer
         Private intMode As Integer
         ''' <summary>
         ''' The label shows the remaining seconds followed by the action text, starting at 10.
@@ -17,15 +17,15 @@ Namespace AudioRecording
         ''' </summary>
         Public Sub StartCountdown(ByVal intCType As PowerAction)
             Try
-                idxCnt = cnsWaitSecond
+                intRemainSecond = cnsWaitSecond
                 intMode = intCType
                 Select Case intMode
                     Case PowerAction.Standby
-                        MessageLabel.Text = idxCnt & cnsStandBy
+                        MessageLabel.Text = intRemainSecond & cnsStandBy
                     Case PowerAction.Hibernate
-                        MessageLabel.Text = idxCnt & cnsHibernate
+                        MessageLabel.Text = intRemainSecond & cnsHibernate
                     Case Else
-                        MessageLabel.Text = idxCnt & cnsPowerOff
+                        MessageLabel.Text = intRemainSecond & cnsPowerOff
                 End Select
                 Refresh()
                 CountdownTimer.Start()
@@ -37,9 +37,9 @@ Namespace AudioRecording
         ''' The timer runs every 1000 ms, so the count goes 10, 9, down to 0, and the form closes
         ''' with OK about ten seconds after StartCountdown.
         ''' </summary>
-        Private Sub tmrMain_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CountdownTimer.Tick
+        Private Sub CountdownTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CountdownTimer.Tick
             Try
-                idxCnt -= 1
+                intRemainSecond -= 1
                 Dim strRes As String
                 strRes = Nothing
                 Select Case intMode
@@ -50,9 +50,9 @@ Namespace AudioRecording
                     Case PowerAction.Hibernate
                         strRes = cnsHibernate
                 End Select
-                MessageLabel.Text = idxCnt & strRes
+                MessageLabel.Text = intRemainSecond & strRes
                 Refresh()
-                If idxCnt = 0 Then
+                If intRemainSecond = 0 Then
                     CountdownTimer.Stop()
                     DialogResult = Windows.Forms.DialogResult.OK
                     Me.Close()
@@ -62,7 +62,7 @@ Namespace AudioRecording
             End Try
         End Sub
 
-        Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
+        Private Sub CancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
             ' Stopping the timer first keeps a later tick from counting down or setting OK after
             ' Cancel.
             CountdownTimer.Stop()

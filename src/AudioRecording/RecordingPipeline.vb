@@ -11,7 +11,7 @@ Namespace AudioRecording
 
         Private mobjTags As TrackTags = Nothing
         Private ReadOnly mstrSessionId As String
-        Private mobjRestartStack As Stack(Of TrackTags) = Nothing
+        Private mobjRecordStack As Stack(Of TrackTags) = Nothing
         Private mobjConvertStack As Stack(Of TrackTags) = Nothing
         Private WithEvents MobjRecThread As WaveRecorder = Nothing
         Private WithEvents MobjCnvThread As RecordingPipeline2 = Nothing
@@ -24,7 +24,7 @@ Namespace AudioRecording
 #Region "イベント"
 
         Public Event MessageRaised As MessageCallback
-        Public Event PairRaised As PairCallback
+        Public Event StatusRaised As StatusCallback
         Public Event ConversionDrained As CompletedCallback
         Public Event ProcessingFinished As FinishedCallback
 
@@ -242,8 +242,8 @@ Namespace AudioRecording
 
                 ' The record loop picks this up within about 500 ms once the recorder is idle. The
                 ' lock keeps this push apart from the loop's pop on its pool thread.
-                SyncLock mobjRestartStack
-                    mobjRestartStack.Push(mobjTags)
+                SyncLock mobjRecordStack
+                    mobjRecordStack.Push(mobjTags)
                 End SyncLock
 
             Catch ex As System.Exception
@@ -256,7 +256,7 @@ Namespace AudioRecording
         ''' Stops only the job with this key. ProcessingFinished is raised once for each stage
         ''' stopped, so up to twice.
         ''' </summary>
-        Friend Sub FlushPending(strKey As String)
+        Friend Sub StopRunning(strKey As String)
             Try
 
                 If MobjRecThread.IsRecording(strKey) Then
@@ -279,7 +279,7 @@ Namespace AudioRecording
         ''' Stops whatever is running without raising ProcessingFinished. The stacks are left as
         ''' they are, so queued jobs still start afterwards.
         ''' </summary>
-        Friend Sub FlushPending()
+        Friend Sub StopRunning()
             Try
 
                 If MobjRecThread.IsRecording() Then
@@ -300,7 +300,7 @@ Namespace AudioRecording
         ''' Or, not OrElse, so both stages are always asked. Jobs still waiting in the stacks do not
         ''' count. An exception gives False.
         ''' </summary>
-        Friend Function HasPending(strKey As String) As Boolean
+        Friend Function IsRunning(strKey As String) As Boolean
             Dim bolResult As Boolean = False
             Try
 
@@ -315,7 +315,7 @@ Namespace AudioRecording
             Return bolResult
         End Function
 
-        Friend Function HasPending() As Boolean
+        Friend Function IsRunning() As Boolean
             Dim bolResult As Boolean = False
             Try
 
@@ -335,7 +335,7 @@ Namespace AudioRecording
         Private Sub RecThread_StatusRaised(strMessage As String, strKey As String) Handles MobjRecThread.StatusRaised
             Try
 
-                RaiseEvent PairRaised(strMessage, strKey)
+                RaiseEvent StatusRaised(strMessage, strKey)
 
             Catch ex As System.Exception
                 '   ログ
@@ -387,7 +387,7 @@ Namespace AudioRecording
         Private Sub CnvThread_ProgressReceived(strMessage As String, strKey As String) Handles MobjCnvThread.ProgressReceived
             Try
 
-                RaiseEvent PairRaised(strMessage, strKey)
+                RaiseEvent StatusRaised(strMessage, strKey)
 
             Catch ex As System.Exception
                 '   ログ
@@ -446,7 +446,7 @@ Namespace AudioRecording
         Private Sub Init()
             Try
 
-                mobjRestartStack = New Stack(Of TrackTags)()
+                mobjRecordStack = New Stack(Of TrackTags)()
                 mobjConvertStack = New Stack(Of TrackTags)()
                 mobjTags = Nothing
                 MobjRecThread = New WaveRecorder()
@@ -486,8 +486,8 @@ Namespace AudioRecording
                     MobjCnvThread = Nothing
                 End If
 
-                mobjRestartStack.Clear()
-                mobjRestartStack = Nothing
+                mobjRecordStack.Clear()
+                mobjRecordStack = Nothing
                 mobjConvertStack.Clear()
                 mobjConvertStack = Nothing
 
@@ -529,14 +529,14 @@ Namespace AudioRecording
         Private Sub RecordLoop()
             Do
                 ' A new job starts only when the recorder is idle.
-                If MobjRecThread.IsRecording() Or mobjRestartStack.Count = 0 Then
+                If MobjRecThread.IsRecording() Or mobjRecordStack.Count = 0 Then
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
                 Else
                     ' Only the pop is locked: Start records until the end time.
                     Dim objItem As TrackTags
-                    SyncLock mobjRestartStack
-                        objItem = mobjRestartStack.Pop()
+                    SyncLock mobjRecordStack
+                        objItem = mobjRecordStack.Pop()
                     End SyncLock
                     MobjRecThread.Start(objItem)
                 End If
@@ -570,9 +570,9 @@ Namespace AudioRecording
         Public Delegate Sub MessageCallback(strMessage As String)
         ''' <summary>
         ''' strKey identifies the job the message belongs to, matching the key passed to
-        ''' FlushPending and HasPending.
+        ''' StopRunning and IsRunning.
         ''' </summary>
-        Public Delegate Sub PairCallback(strMessage As String, strKey As String)
+        Public Delegate Sub StatusCallback(strMessage As String, strKey As String)
         Public Delegate Sub CompletedCallback()
         Public Delegate Sub FinishedCallback()
 

@@ -56,7 +56,7 @@ Namespace AudioRecording
         ''' <summary>
         ''' Stored reservations as TagRecord items, looked up by string key or by 1-based index.
         ''' </summary>
-        Private ReadOnly mSimpleField As Collection
+        Private ReadOnly mReservations As Collection
 
         '===================================================================================================================
         'コンストラクタ
@@ -64,7 +64,7 @@ Namespace AudioRecording
         Public Sub New()
 
             Try
-                mSimpleField = New Collection
+                mReservations = New Collection
             Catch ex As Exception
             End Try
 
@@ -74,7 +74,7 @@ Namespace AudioRecording
         '-------------------------------------------------------------------------------------------------------------------
         Public ReadOnly Property Count() As Integer
             Get
-                Return mSimpleField.Count
+                Return mReservations.Count
             End Get
         End Property
 
@@ -88,7 +88,7 @@ Namespace AudioRecording
 
             Try
                 ' An unknown key throws; the error is raised as an event and False returned.
-                mSimpleField.Remove(keyString)
+                mReservations.Remove(keyString)
             Catch ex As Exception
                 RaiseEvent ErrorRaised(ex)
                 ret = False
@@ -101,10 +101,10 @@ Namespace AudioRecording
         ''' Stores the record under its SearchKey, replacing one already stored under that key.
         ''' </summary>
         Public Sub ReserveUpdate(ByVal record As TagHelpers.TagRecord)
-            If mSimpleField.Contains(record.SearchKey) Then
-                mSimpleField.Remove(record.SearchKey)
+            If mReservations.Contains(record.SearchKey) Then
+                mReservations.Remove(record.SearchKey)
             End If
-            mSimpleField.Add(record, record.SearchKey)
+            mReservations.Add(record, record.SearchKey)
         End Sub
 
         Public Function GetItem(ByVal keyString As String) As TagHelpers.TagRecord
@@ -113,7 +113,7 @@ Namespace AudioRecording
 
             Try
                 ' An unknown key raises ErrorRaised and returns the default record.
-                ret = CType(mSimpleField(keyString), TagHelpers.TagRecord)
+                ret = CType(mReservations(keyString), TagHelpers.TagRecord)
 
             Catch ex As Exception
                 RaiseEvent ErrorRaised(ex)
@@ -129,7 +129,7 @@ Namespace AudioRecording
             ' Collection indexes start at 1; an index out of range returns the default record
             ' without raising ErrorRaised.
             Try
-                ret = CType(mSimpleField(index), TagHelpers.TagRecord)
+                ret = CType(mReservations(index), TagHelpers.TagRecord)
 
             Catch ex As Exception
             End Try
@@ -179,7 +179,7 @@ Namespace AudioRecording
                 '===================================================================================================================
                 Dim fld As TagHelpers.TagRecord
 
-                For Each item In mSimpleField
+                For Each item In mReservations
                     fld = CType(item, TagHelpers.TagRecord)
 
                     ' Every row is written with the enabled column as True, whatever the stored
@@ -247,20 +247,20 @@ Namespace AudioRecording
                 ' instant so they share one time base.
                 Dim dtNow As DateTime = Now
 
-                Dim sjfMach As ArrayList = ART_JoyFieldTime(startTime, stopTIme, dayOfWeek, title, dtNow)
-                Dim sjfList As ArrayList
+                Dim newSlots As ArrayList = ExpandSlots(startTime, stopTIme, dayOfWeek, title, dtNow)
+                Dim storedSlots As ArrayList
 
                 '曜指定は今日以降のデータを取得
                 If dayOfWeek = 0 Then
-                    sjfList = GetScheduledSlots(startTime)
+                    storedSlots = GetScheduledSlots(startTime)
                 Else
-                    sjfList = GetScheduledSlots(dtNow)
+                    storedSlots = GetScheduledSlots(dtNow)
                 End If
 
-                For Each aItem In sjfMach
+                For Each aItem In newSlots
                     Dim matchItem As ReservationSlot = CType(aItem, ReservationSlot)
 
-                    For Each oItem In sjfList
+                    For Each oItem In storedSlots
                         Dim objItem As ReservationSlot = CType(oItem, ReservationSlot)
 
                         '時間が被っている
@@ -294,10 +294,10 @@ Namespace AudioRecording
                 ret.Clear()
 
                 Dim depData As TagHelpers.TagRecord
-                For Each depItem In mSimpleField
+                For Each depItem In mReservations
                     depData = CType(depItem, TagHelpers.TagRecord)
 
-                    Dim objData As ArrayList = ART_JoyFieldTime(depData.StartDate, depData.EndDate, depData.DayOfWeek, depData.SearchKey, startTime)
+                    Dim objData As ArrayList = ExpandSlots(depData.StartDate, depData.EndDate, depData.DayOfWeek, depData.SearchKey, startTime)
                     For Each item In objData
                         Dim entData As ReservationSlot = CType(item, ReservationSlot)
 
@@ -318,7 +318,7 @@ Namespace AudioRecording
         ''' Turns one reservation into slots: a one-off gives at most one slot, a weekday mask gives
         ''' one slot per matching day in the next 91 days. On error the list is empty.
         ''' </summary>
-        Private Function ART_JoyFieldTime(startTime As DateTime, endTime As DateTime, dayOfWeek As Integer, title As String, nowTime As DateTime) As ArrayList
+        Private Function ExpandSlots(startTime As DateTime, endTime As DateTime, dayOfWeek As Integer, title As String, nowTime As DateTime) As ArrayList
 
             Dim ret As New ArrayList
 
@@ -329,13 +329,13 @@ Namespace AudioRecording
                 If dayOfWeek = 0 Then
                     '終了時間が現在時刻より後なら
                     If endTime > nowTime Then
-                        Dim sjf As New ReservationSlot
+                        Dim slot As New ReservationSlot
 
-                        sjf.Start = startTime
-                        sjf.End = endTime
-                        sjf.Title = title
+                        slot.Start = startTime
+                        slot.End = endTime
+                        slot.Title = title
 
-                        ret.Add(sjf)
+                        ret.Add(slot)
                     End If
                 Else
                     Dim ymdNow As DateTime = nowTime  '現在の時刻
@@ -344,7 +344,7 @@ Namespace AudioRecording
                     ' Runs for cnt 0 through MAX_DAY_OF_YEAR, i.e. 91 days including the day of
                     ' nowTime.
                     Do
-                        Dim sjf As New ReservationSlot
+                        Dim slot As New ReservationSlot
                         Dim stt As DateTime = DateTime.MinValue
                         Dim edt As DateTime = DateTime.MinValue
 
@@ -374,11 +374,11 @@ Namespace AudioRecording
                                 edt = edt.AddDays(+7)
                             End If
 
-                            sjf.Start = stt
-                            sjf.End = edt
-                            sjf.Title = title
+                            slot.Start = stt
+                            slot.End = edt
+                            slot.Title = title
 
-                            ret.Add(sjf)
+                            ret.Add(slot)
                         End If
 
                         ' ymdNow keeps the time of day of nowTime; only its date is used above.

@@ -227,7 +227,7 @@ Partial Public Class ReserveForm
         Try
             ' Any exception, including MobjTask still being Nothing before Load, is reported and
             ' answered with False.
-            Return MobjTask.HasPending()
+            Return MobjTask.IsRunning()
         Catch ex As Exception
             RaiseEvent ErrorOccurred(ex)                                  'メインフォームにメッセージを通知
             Return False
@@ -247,7 +247,7 @@ Partial Public Class ReserveForm
         Try
             ' No key is passed here, unlike BreakCall and DeleteCall, which pass a single
             ' reservation's key.
-            MobjTask.FlushPending()
+            MobjTask.StopRunning()
         Catch ex As Exception
             RaiseEvent ErrorOccurred(ex)                                  'メインフォームにメッセージを通知
         End Try
@@ -383,7 +383,7 @@ Partial Public Class ReserveForm
     Private Function DeleteReserve(ByVal strSubject As String) As Boolean
 
         Try
-            MobjTask.FlushPending(strSubject)                              '録音/編集中止処理
+            MobjTask.StopRunning(strSubject)                              '録音/編集中止処理
         Catch ex As Exception
             RaiseEvent ErrorOccurred(ex)                                   'フォームメッセージを通知
         End Try
@@ -579,7 +579,7 @@ Partial Public Class ReserveForm
                 ' Each reservation is removed by its key, and any pending recording or processing
                 ' for it is flushed as well.
                 MobjReserveDB.RemoveReservation(objSub.Text)              'DBから削除する
-                MobjTask.FlushPending(objSub.Text)
+                MobjTask.StopRunning(objSub.Text)
 
             Next
 
@@ -624,7 +624,7 @@ Partial Public Class ReserveForm
                     Next
 
                     '== 録音/編集中の項目は変更できない
-                    If MobjTask.HasPending(objSub.Text) Then
+                    If MobjTask.IsRunning(objSub.Text) Then
                         ' A reservation whose key still has pending recording or processing cannot
                         ' be edited; only this message is shown.
                         MessageBox.Show("録音/編集中は変更できません", "予約変更", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -670,7 +670,7 @@ Partial Public Class ReserveForm
             '== 選択された録音中止処理
             For Each objListViewItem As ListViewItem In ReserveList.SelectedItems
                 Dim objSub As ListViewItem.ListViewSubItem = objListViewItem.SubItems(KeyColumn)   'サブアイテム
-                MobjTask.FlushPending(objSub.Text)
+                MobjTask.StopRunning(objSub.Text)
             Next
 
         Catch ex As Exception
@@ -1169,19 +1169,18 @@ Partial Public Class ReserveForm
 
     '******************************************************************************
     '* 機能      ステート
-    '* 関数名    Private Sub UpdateState(ByVal strKey As String, ByVal strMessage As String)
+    '* 関数名    Private Sub UpdateState(ByVal strMessage As String, ByVal strKey As String)
     '* 処理      Private,Sub
     '* 戻り値 
     '* 機能説明  予約の状態表示を更新します
     '******************************************************************************
-    Private Sub UpdateState(ByVal strKey As String, ByVal strMessage As String) Handles MobjTask.PairRaised
+    Private Sub UpdateState(ByVal strMessage As String, ByVal strKey As String) Handles MobjTask.StatusRaised
 
         Try
-            ' The event's second argument is matched against the key column, and its first
-            ' argument becomes the status text shown in column 0.
-            SetContent(strMessage, strKey)                          '項目を検索して文字を書き込む
+            ' The row whose key column matches strKey shows strMessage in column 0.
+            SetContent(strKey, strMessage)                          '項目を検索して文字を書き込む
         Catch ex As Exception
-            RaiseEvent MessageRaised(strKey)                        '状態通知
+            RaiseEvent MessageRaised(strMessage)                    '状態通知
         End Try
 
     End Sub
@@ -1224,7 +1223,7 @@ Partial Public Class ReserveForm
     Private Sub RefreshWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
 
         Try
-            If MbytPowerMode = PowerNone OrElse MobjTask.HasPending() Then
+            If MbytPowerMode = PowerNone OrElse MobjTask.IsRunning() Then
                 Exit Sub
             End If
 
