@@ -427,9 +427,9 @@ Partial Public Class ReserveForm
                     Application.DoEvents()
                     objItem = CType(objListViewItem, ListViewItem)
 
-                    ' Sub-item 10 is the zero-width ColumnId, which holds the reservation's SearchKey
-                    ' as its key; KeyColumn names the same index. Every row whose key matches gets
-                    ' the new text in column 0, not just the first.
+                    ' Sub-item KeyColumn is the zero-width ColumnId, which holds the reservation's
+                    ' SearchKey. Every row whose key matches gets the new text in column 0, not just
+                    ' the first.
                     If objItem.SubItems(KeyColumn).Text = strSubject Then
                         intIndex = ReserveList.Items.IndexOf(objItem)
                         ReserveList.Items(intIndex).Text = strContent
